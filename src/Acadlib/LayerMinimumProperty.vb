@@ -415,4 +415,20 @@ Public Class LayerMinimumProperty
 
 End Class
 
+''' <summary>
+''' シェープのレイヤ設定：0=作成、1=メニュー指定のレイヤ、2=式に従う
+''' </summary>
+Public Enum LAYERSETTING_STATUS
+    LROP_CURRENT_XLS = 1
+    LROP_CUSTOM = 2
+End Enum
+
+''' <summary>
+''' シェープの色設定：0=シェープデータ、1=メニュー指定の色、2=式に従う
+''' </summary>
+Public Enum COLORSETTING_STATUS
+    COL_CURRENT_XLS = 1
+    COL_CUSTOM = 2
+End Enum
+
 End Namespace

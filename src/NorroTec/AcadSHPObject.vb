@@ -47,6 +47,108 @@ Namespace NorroTec
         End Sub
 
         '------------------------------------
+        '機能:SHPObjectからデータ設定
+        '引数:SHPObjectクラスオブジェクト
+        '戻値:なし
+        '備考:頂点は呼び出し側がSHPDestroyObjectする前にコピーする
+        '   :Z値はZタイプのみ、M値はMタイプのみ
+        '------------------------------------
+        Public Sub SetData(ByVal shpObj As Shapelib.SHPObject)
+            Dim hasZ, hasM, isPolygon As Boolean
+            Select Case shpObj.eType
+                Case Shapelib.ShapeType.SHPT_POINTZ, Shapelib.ShapeType.SHPT_MULTIPOINTZ, Shapelib.ShapeType.SHPT_POLYLINEZ
+                    hasZ = True
+                Case Shapelib.ShapeType.SHPT_POLYGONZ
+                    hasZ = True
+                    isPolygon = True
+                Case Shapelib.ShapeType.SHPT_POINTM, Shapelib.ShapeType.SHPT_MULTIPOINTM, Shapelib.ShapeType.SHPT_POLYLINEM
+                    hasM = True
+                Case Shapelib.ShapeType.SHPT_POLYGONM
+                    hasM = True
+                    isPolygon = True
+                Case Shapelib.ShapeType.SHPT_POLYGON
+                    isPolygon = True
+            End Select
+            m_eType = shpObj.eType
+            m_nShapeId = shpObj.nShapeId
+            m_arPart = New Collection
+
+            Dim nVertices As Integer = shpObj.nVertices
+            Dim adX(nVertices - 1), adY(nVertices - 1), adZ(nVertices - 1), adM(nVertices - 1) As Double
+            If 0 < nVertices Then
+                System.Runtime.InteropServices.Marshal.Copy(shpObj.padfX, adX, 0, nVertices)
+                System.Runtime.InteropServices.Marshal.Copy(shpObj.padfY, adY, 0, nVertices)
+                If hasZ Then System.Runtime.InteropServices.Marshal.Copy(shpObj.padfZ, adZ, 0, nVertices)
+                If hasM Then System.Runtime.InteropServices.Marshal.Copy(shpObj.padfM, adM, 0, nVertices)
+            End If
+            ' 点・マルチポイントはパートを持たないので全頂点で1パート
+            Dim anPartStart() As Integer = {0}
+            If 0 < shpObj.nParts Then
+                ReDim anPartStart(shpObj.nParts - 1)
+                System.Runtime.InteropServices.Marshal.Copy(shpObj.paPartStart, anPartStart, 0, shpObj.nParts)
+            End If
+            For iPart As Integer = 0 To anPartStart.Length - 1
+                Dim iEnd As Integer = nVertices
+                If iPart < anPartStart.Length - 1 Then iEnd = anPartStart(iPart + 1)
+                ' 頂点のないパートは作らない
+                If iEnd <= anPartStart(iPart) Then Continue For
+                Dim part As New AcadSHPSinglePart
+                For iVertex As Integer = anPartStart(iPart) To iEnd - 1
+                    part.coords.Add(New Point3d(adX(iVertex), adY(iVertex), adZ(iVertex)))
+                    If hasM Then part.mValues.Add(adM(iVertex))
+                Next
+                ' ポリゴンは右回りが外周、左回りが穴
+                If isPolygon Then
+                    If IsClockWize(part.coords) Then
+                        part.type = Shapelib.PartType.SHPP_OUTERRING
+                    Else
+                        part.type = Shapelib.PartType.SHPP_INNERRING
+                    End If
+                End If
+                m_arPart.Add(part)
+            Next
+
+            m_pntMin = New Point3d(shpObj.dfXMin, shpObj.dfYMin, shpObj.dfZMin)
+            m_pntMax = New Point3d(shpObj.dfXMax, shpObj.dfYMax, shpObj.dfZMax)
+            m_dMValueMin = shpObj.dfMMin
+            m_dMValueMax = shpObj.dfMMax
+            m_oBoundBlock.Set(m_pntMin, m_pntMax)
+        End Sub
+
+        '------------------------------------
+        '機能:バウンディングボックス上の文字挿入位置取得
+        '引数:pnt=挿入位置(戻り)、min/max=バウンディングボックス、position=配置
+        '戻値:なし
+        '備考:左上(TL)～右下(BR)、中央は中間点
+        '------------------------------------
+        Private Shared Sub GetInsPos(ByRef pnt As Point3d, ByVal min As Point3d, ByVal max As Point3d, _
+                                     ByVal position As TextPositionProperty.TextPositionInBoundBlock)
+            Dim x As Double = (min.X + max.X) / 2
+            Dim y As Double = (min.Y + max.Y) / 2
+            Select Case position
+                Case TextPositionProperty.TextPositionInBoundBlock.TPBB_TL, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_ML, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_BL
+                    x = min.X
+                Case TextPositionProperty.TextPositionInBoundBlock.TPBB_TR, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_MR, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_BR
+                    x = max.X
+            End Select
+            Select Case position
+                Case TextPositionProperty.TextPositionInBoundBlock.TPBB_TL, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_TC, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_TR
+                    y = max.Y
+                Case TextPositionProperty.TextPositionInBoundBlock.TPBB_BL, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_BC, _
+                     TextPositionProperty.TextPositionInBoundBlock.TPBB_BR
+                    y = min.Y
+            End Select
+            pnt = New Point3d(x, y, min.Z)
+        End Sub
+
+        '------------------------------------
         '機能:Shapeタイプ設定・取得
         '引数:なし
         '戻値:なし

@@ -12,7 +12,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports norroTec.SYVAVIA.Acadlib
 Imports norroTec.SYVAVIA.WelviDorlib
 
-Imports Shapelib
+Imports norroTec.SYVAVIA.NorroTec.Shapelib
 
 
 Namespace NorroTec

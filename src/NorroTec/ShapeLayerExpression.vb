@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports System.Windows.Forms
 Imports Microsoft.Win32
-Imports Shapelib
+Imports norroTec.SYVAVIA.NorroTec.Shapelib
 Imports norroTec.SYVAVIA.Acadlib
 Imports norroTec.SYVAVIA.WelviDorlib
 

@@ -629,14 +629,14 @@ Public Class ShapeLoadOption
         m_arAttribName = New StringCollection
         ' The attribute and text styles are separate instances and are loaded and saved under
         ' different names.
-        m_oAttdefStyleProperty = New norroTec.SYVAVIA.Acadlib.TextStyleMinimumProperty
+        m_oAttdefStyleProperty = New Global.norroTec.SYVAVIA.Acadlib.TextStyleMinimumProperty
         m_bAttdefColorSameAsShape = False
         m_eAttdefPosition = TextPositionProperty.TextPositionInBoundBlock.TPBB_MC
         m_eAttdefStack = TextPositionProperty.MultiTextStack.MTS_VERT
 
         m_bCreateText = False
         m_arTextAttribName = New StringCollection
-        m_oTextStyleProperty = New norroTec.SYVAVIA.Acadlib.TextStyleMinimumProperty
+        m_oTextStyleProperty = New Global.norroTec.SYVAVIA.Acadlib.TextStyleMinimumProperty
         m_nTextLayerMode = 0
         m_oTextLayerProperty = New LayerMinimumProperty("")
         m_bTextColorSameAsShape = False

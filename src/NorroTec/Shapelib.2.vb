@@ -212,16 +212,24 @@ Namespace NorroTec
         ''' </summary>
         ''' <param name="nSHPType">シェイプID</param>
         ''' <returns>シェイプ種類の文字列を返す．</returns>
-        Declare Function SHPTypeName Lib "shapelib.dll" ( _
-            ByVal nSHPType As ShapeType) As String
+        Private Declare Function __SHPTypeName Lib "shapelib.dll" Alias "SHPTypeName" ( _
+            ByVal nSHPType As ShapeType) As IntPtr
+
+        Public Shared Function SHPTypeName(ByVal nSHPType As ShapeType) As String
+            Return Marshal.PtrToStringAnsi(__SHPTypeName(nSHPType))
+        End Function
 
         ''' <summary>
         ''' パート種類の文字列を取得する．
         ''' </summary>
         ''' <param name="nPartType">パートタイプ</param>
         ''' <returns>パート種類の文字列を返す．</returns>
-        Declare Function SHPPartTypeName Lib "shapelib.dll" ( _
-            ByVal nPartType As PartType) As String
+        Private Declare Function __SHPPartTypeName Lib "shapelib.dll" Alias "SHPPartTypeName" ( _
+            ByVal nPartType As PartType) As IntPtr
+
+        Public Shared Function SHPPartTypeName(ByVal nPartType As PartType) As String
+            Return Marshal.PtrToStringAnsi(__SHPPartTypeName(nPartType))
+        End Function
 
     End Class
 

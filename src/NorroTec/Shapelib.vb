@@ -46,7 +46,15 @@ Namespace NorroTec
 
         Declare Function DBFReadDoubleAttribute Lib "shapelib.dll" (ByVal hDBF As IntPtr, ByVal nShapeIndex As Integer, ByVal nFieldIndex As Integer) As Double
 
-        Declare Function DBFReadStringAttribute Lib "shapelib.dll" (ByVal hDBF As IntPtr, ByVal nShapeIndex As Integer, ByVal nFieldIndex As Integer) As String
+        Private Declare Function __DBFReadStringAttribute Lib "shapelib.dll" _
+         Alias "DBFReadStringAttribute" (ByVal hDBF As IntPtr, ByVal nShapeIndex As Integer, ByVal nFieldIndex As Integer) As IntPtr
+
+        ''' <summary>
+        ''' The text stays in shapelib's own buffer, so it is copied here and never freed.
+        ''' </summary>
+        Public Shared Function DBFReadStringAttribute(ByVal hDBF As IntPtr, ByVal nShapeIndex As Integer, ByVal nFieldIndex As Integer) As String
+            Return Marshal.PtrToStringAnsi(__DBFReadStringAttribute(hDBF, nShapeIndex, nFieldIndex))
+        End Function
 
         Private Declare Function __DBFWriteIntegerAttribute Lib "shapelib.dll" _
          Alias "DBFWriteIntegerAttribute" (ByVal hDBF As IntPtr, ByVal nShapeIndex As Integer, ByVal nFieldIndex As Integer, ByVal nValue As Integer) As Integer
@@ -114,8 +122,12 @@ Namespace NorroTec
 
         End Function
 
-        Declare Function DBFReadTuple Lib "shapelib.dll" ( _
-              ByVal hDBF As IntPtr, ByVal nEntity As Integer) As String
+        Private Declare Function __DBFReadTuple Lib "shapelib.dll" Alias "DBFReadTuple" ( _
+              ByVal hDBF As IntPtr, ByVal nEntity As Integer) As IntPtr
+
+        Public Shared Function DBFReadTuple(ByVal hDBF As IntPtr, ByVal nEntity As Integer) As String
+            Return Marshal.PtrToStringAnsi(__DBFReadTuple(hDBF, nEntity))
+        End Function
 
         Private Declare Function __DBFWriteTuple Lib "shapelib.dll" _
           Alias "DBFWriteTuple" (ByVal hDBF As IntPtr, ByVal nEntity As Integer, _

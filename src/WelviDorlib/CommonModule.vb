@@ -101,7 +101,7 @@ Module CommonModule
     '========================================================================================
     Function ReadSHPandDBFFile(ByVal shp_filename As String, _
                                ByVal optionValue As ShapeLoadOption) As Boolean
-        ReadSHPandDBFFile = True
+        ReadSHPandDBFFile = False
         Dim hSHP As IntPtr = IntPtr.Zero
         Dim hDBF As IntPtr = IntPtr.Zero
         Try
@@ -391,6 +391,53 @@ Module CommonModule
 
         ' Reached on both paths, so the handle opened above is always closed.
         SHPClose(hSHP)
+    End Function
+
+    '========================================================================================
+    '== Minimum Extents
+    '========================================================================================
+    ''' <summary>
+    ''' Gives the extents of the smallest shape in the file: the one whose shorter side, a zero
+    ''' side ignored, is the least, as the auto hatch scale of ReadSHPandDBFFile takes it. False
+    ''' when the file can't be read or no shape has an extent (points only).
+    ''' </summary>
+    Function GetMinimumExtents(ByVal shp_filename As String, _
+                               ByRef ext As Extents3d) As Boolean
+        GetMinimumExtents = False
+        Dim adMinBound(3), adMaxBound(3) As Double
+        Dim nEntities As Integer
+        Dim nShapeType As ShapeType
+        Dim pAcadSHPObject As AcadSHPObject
+        Dim pBound3d As Vector3d
+        Dim minSize As Double = Double.MaxValue
+        Dim tmpSize As Double
+        Dim hSHP As IntPtr = SHPOpen(shp_filename, "rb")
+        If hSHP = IntPtr.Zero Then Return False
+        Try
+            SHPGetInfo(hSHP, nEntities, nShapeType, adMinBound, adMaxBound)
+            For i As Integer = 0 To nEntities - 1
+                Dim pSHPObjectPtr As IntPtr = SHPReadObject(hSHP, i)
+                If pSHPObjectPtr = IntPtr.Zero Then Continue For
+                Dim pSHPObject = New SHPObject
+                Marshal.PtrToStructure(pSHPObjectPtr, pSHPObject)
+                pAcadSHPObject = New AcadSHPObject(pSHPObject)
+                SHPDestroyObject(pSHPObjectPtr)
+                pBound3d = pAcadSHPObject.shapeMaxPoint - pAcadSHPObject.shapeMinPoint
+                tmpSize = Double.MaxValue
+                If 0.0 < pBound3d.X Then tmpSize = pBound3d.X
+                If 0.0 < pBound3d.Y Then tmpSize = Math.Min(tmpSize, pBound3d.Y)
+                If tmpSize < minSize Then
+                    minSize = tmpSize
+                    ext = New Extents3d(pAcadSHPObject.shapeMinPoint, pAcadSHPObject.shapeMaxPoint)
+                    GetMinimumExtents = True
+                End If
+            Next
+        Catch e As System.Exception
+            ErrMsgBox("GetMinimumExtents", e.Message, My.Resources.IDS_ERR_CAPTION_ANALYZE_DATA, MessageBoxIcon.Error)
+            GetMinimumExtents = False
+        Finally
+            SHPClose(hSHP)
+        End Try
     End Function
 
     '========================================================================================
