@@ -22,16 +22,38 @@ End Namespace
 
 Namespace Autodesk.AutoCAD.Interop
 
-    Friend Module InteropHelpers
-        ''' <summary>Index of a name (without case) or of a number; -1 when a name is not found.</summary>
-        Friend Function IndexOf(Of T)(ByVal items As List(Of T), ByVal index As Object, ByVal getName As Func(Of T, String)) As Integer
+    ''' <summary>
+    ''' A list of named automation objects: Count, Item by number or by name (without case;
+    ''' Nothing for an unknown name, a number out of range throws), and enumeration.
+    ''' </summary>
+    Public MustInherit Class AcadCollection(Of T As Class)
+        Implements IEnumerable
+
+        Protected ReadOnly m_list As New List(Of T)
+
+        Protected MustOverride Function ItemName(ByVal x As T) As String
+
+        Public ReadOnly Property Count() As Integer
+            Get
+                Return m_list.Count
+            End Get
+        End Property
+
+        Public Function Item(ByVal index As Object) As T
             If TypeOf index Is String Then
-                Return items.FindIndex(Function(x) String.Equals(getName(x), CStr(index), StringComparison.OrdinalIgnoreCase))
+                Return m_list.Find(Function(x) String.Equals(ItemName(x), CStr(index), StringComparison.OrdinalIgnoreCase))
             End If
             Dim i As Integer = CInt(index)
-            If i < 0 OrElse i >= items.Count Then Throw New ArgumentException("index out of range: " & i)
-            Return i
+            If i < 0 OrElse i >= m_list.Count Then Throw New ArgumentException("index out of range: " & i)
+            Return m_list(i)
         End Function
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return m_list.GetEnumerator()
+        End Function
+    End Class
+
+    Friend Module InteropHelpers
 
         ''' <summary>Insert position for an Object index: clamped to 0..count; a missing index appends.</summary>
         Friend Function InsertPos(ByVal index As Object, ByVal count As Integer) As Integer
@@ -64,28 +86,14 @@ Namespace Autodesk.AutoCAD.Interop
 
     ''' <summary>The loaded menu groups: one named "ACAD". Item(name) is Nothing for an unknown name.</summary>
     Public Class AcadMenuGroups
-        Implements IEnumerable
-
-        Private ReadOnly m_list As New List(Of AcadMenuGroup)
+        Inherits AcadCollection(Of AcadMenuGroup)
 
         Friend Sub New()
             m_list.Add(New AcadMenuGroup("ACAD"))
         End Sub
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
-        Public Function Item(ByVal index As Object) As AcadMenuGroup
-            Dim i As Integer = IndexOf(m_list, index, Function(g) g.Name)
-            If i < 0 Then Return Nothing
-            Return m_list(i)
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_list.GetEnumerator()
+        Protected Overrides Function ItemName(ByVal x As AcadMenuGroup) As String
+            Return x.Name
         End Function
     End Class
 
@@ -119,9 +127,7 @@ Namespace Autodesk.AutoCAD.Interop
 
     ''' <summary>Popup menus of a group. Add always makes a new menu.</summary>
     Public Class AcadPopupMenus
-        Implements IEnumerable
-
-        Private ReadOnly m_list As New List(Of AcadPopupMenu)
+        Inherits AcadCollection(Of AcadPopupMenu)
 
         Friend Sub New()
         End Sub
@@ -132,30 +138,16 @@ Namespace Autodesk.AutoCAD.Interop
             Return m
         End Function
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
-        ''' <summary>By index or name; Nothing for an unknown name.</summary>
-        Public Function Item(ByVal index As Object) As AcadPopupMenu
-            Dim i As Integer = IndexOf(m_list, index, Function(m) m.Name)
-            If i < 0 Then Return Nothing
-            Return m_list(i)
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_list.GetEnumerator()
+        Protected Overrides Function ItemName(ByVal x As AcadPopupMenu) As String
+            Return x.Name
         End Function
     End Class
 
     ''' <summary>A popup menu: its items, and whether (and where) it is on the menu bar.</summary>
     Public Class AcadPopupMenu
-        Implements IEnumerable
+        Inherits AcadCollection(Of AcadPopupMenuItem)
 
         Private ReadOnly m_name As String
-        Private ReadOnly m_items As New List(Of AcadPopupMenuItem)
         Private m_onMenuBar As Boolean
         Private m_menuBarIndex As Integer = -1
 
@@ -169,22 +161,14 @@ Namespace Autodesk.AutoCAD.Interop
             End Get
         End Property
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_items.Count
-            End Get
-        End Property
-
-        Public Function Item(ByVal index As Object) As AcadPopupMenuItem
-            Dim i As Integer = IndexOf(m_items, index, Function(x) x.Label)
-            If i < 0 Then Return Nothing
-            Return m_items(i)
+        Protected Overrides Function ItemName(ByVal x As AcadPopupMenuItem) As String
+            Return x.Label
         End Function
 
         ''' <summary>Inserts an item at index (clamped, so Count + 1 appends).</summary>
         Public Function AddMenuItem(ByVal index As Object, ByVal label As String, ByVal macro As String) As AcadPopupMenuItem
             Dim it As New AcadPopupMenuItem(label, macro)
-            m_items.Insert(InsertPos(index, m_items.Count), it)
+            m_list.Insert(InsertPos(index, m_list.Count), it)
             Return it
         End Function
 
@@ -207,10 +191,6 @@ Namespace Autodesk.AutoCAD.Interop
                 Return m_menuBarIndex
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_items.GetEnumerator()
-        End Function
     End Class
 
     Public Class AcadPopupMenuItem
@@ -253,9 +233,7 @@ Namespace Autodesk.AutoCAD.Interop
 
     ''' <summary>Toolbars of a group. Add returns the existing toolbar of that name, if any.</summary>
     Public Class AcadToolbars
-        Implements IEnumerable
-
-        Private ReadOnly m_list As New List(Of AcadToolbar)
+        Inherits AcadCollection(Of AcadToolbar)
 
         Friend Sub New()
         End Sub
@@ -268,21 +246,8 @@ Namespace Autodesk.AutoCAD.Interop
             Return t
         End Function
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
-        ''' <summary>By index or name; Nothing for an unknown name.</summary>
-        Public Function Item(ByVal index As Object) As AcadToolbar
-            Dim i As Integer = IndexOf(m_list, index, Function(t) t.Name)
-            If i < 0 Then Return Nothing
-            Return m_list(i)
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_list.GetEnumerator()
+        Protected Overrides Function ItemName(ByVal x As AcadToolbar) As String
+            Return x.Name
         End Function
     End Class
 
@@ -292,13 +257,12 @@ Namespace Autodesk.AutoCAD.Interop
     ''' right the buttons stack vertically; a hidden toolbar reports 0 × 0.
     ''' </summary>
     Public Class AcadToolbar
-        Implements IEnumerable
+        Inherits AcadCollection(Of AcadToolbarItem)
 
         Private Const ButtonSize As Integer = 24
         Private Const Frame As Integer = 8
 
         Private ReadOnly m_name As String
-        Private ReadOnly m_items As New List(Of AcadToolbarItem)
         Private m_left As Integer
         Private m_top As Integer
         Private m_visible As Boolean = True
@@ -315,23 +279,15 @@ Namespace Autodesk.AutoCAD.Interop
             End Get
         End Property
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_items.Count
-            End Get
-        End Property
-
-        Public Function Item(ByVal index As Object) As AcadToolbarItem
-            Dim i As Integer = IndexOf(m_items, index, Function(x) x.Name)
-            If i < 0 Then Return Nothing
-            Return m_items(i)
+        Protected Overrides Function ItemName(ByVal x As AcadToolbarItem) As String
+            Return x.Name
         End Function
 
         ''' <summary>Inserts a button at index (clamped); flyoutButton is accepted and not used.</summary>
         Public Function AddToolbarButton(ByVal index As Object, ByVal name As String, ByVal helpString As String,
                                          ByVal macro As String, ByVal flyoutButton As Object) As AcadToolbarItem
             Dim it As New AcadToolbarItem(name, helpString, macro)
-            m_items.Insert(InsertPos(index, m_items.Count), it)
+            m_list.Insert(InsertPos(index, m_list.Count), it)
             Return it
         End Function
 
@@ -356,7 +312,7 @@ Namespace Autodesk.AutoCAD.Interop
         Public ReadOnly Property Width() As Integer
             Get
                 If Not m_visible Then Return 0
-                Dim n As Integer = Math.Max(1, m_items.Count)
+                Dim n As Integer = Math.Max(1, m_list.Count)
                 Select Case m_dock
                     Case Common.AcToolbarDockStatus.acToolbarDockLeft, Common.AcToolbarDockStatus.acToolbarDockRight
                         Return ButtonSize + Frame
@@ -372,7 +328,7 @@ Namespace Autodesk.AutoCAD.Interop
         Public ReadOnly Property Height() As Integer
             Get
                 If Not m_visible Then Return 0
-                Dim n As Integer = Math.Max(1, m_items.Count)
+                Dim n As Integer = Math.Max(1, m_list.Count)
                 Select Case m_dock
                     Case Common.AcToolbarDockStatus.acToolbarDockLeft, Common.AcToolbarDockStatus.acToolbarDockRight
                         Return n * ButtonSize + Frame
@@ -417,10 +373,6 @@ Namespace Autodesk.AutoCAD.Interop
         Public Sub Dock(ByVal side As Common.AcToolbarDockStatus)
             m_dock = side
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_items.GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>A toolbar button: name (tooltip), help string, macro and its two bitmaps.</summary>
