@@ -386,8 +386,12 @@ Namespace NorroTec
             ''' <param name="bAcsend">昇順のソートであることを表すフラグ（デフォルトは、Trueとする。FalseはDesc順）</param>
             ''' <remarks>値を変更する。</remarks>
             Public Sub sort(Optional ByVal bAcsend As Boolean = True)
-                ' The values are strings, so numeric columns sort as text: "10" comes before "9".
-                If bAcsend Then
+                ' The values are strings. Numeric columns sort by value, so "9" comes before "10",
+                ' with any value that is not a number first; other columns sort as text.
+                If Me.m_oField.type = FieldType.FTDouble Or Me.m_oField.type = FieldType.FTInteger Then
+                    Me.m_arRawValue.Sort(Comparer(Of Object).Create(Function(x, y) If(IsNumeric(x) And IsNumeric(y), CDbl(x).CompareTo(CDbl(y)), IsNumeric(x).CompareTo(IsNumeric(y)))))
+                    If Not bAcsend Then Me.m_arRawValue.Reverse()
+                ElseIf bAcsend Then
                     Me.m_arRawValue.Sort()
                 Else
                     ' Descending order ignores case, while ascending uses the default comparer.
