@@ -392,12 +392,57 @@ Partial Public Class DlgShpLoadOption
 		End Try
 	End Sub
 
+	''' <summary>
+	''' The dialogs use 0 for one layer or colour and 1 for rules by attribute, where the options use
+	''' 1 and 2. They get their own rule list, so rules rebuilt in a cancelled dialog stay out of the
+	''' options.
+	''' </summary>
 	Private Sub BtnShapeLayer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
 	Handles m_BtnLayer.Click
+		Try
+			Dim dlg As New DlgShapeLayer
+			dlg.existDbf = m_bExistDbf
+			dlg.fieldData = m_arDBFFieldData
+			dlg.layerproperty = New LayerMinimumProperty(m_oOptionValue.shapeLayerProperty)
+			dlg.layerMode = If(m_oOptionValue.shapeLayerMode = LAYERSETTING_STATUS.LROP_CUSTOM, 1, 0)
+			dlg.layerMethod = m_oOptionValue.shapeLayerMethod
+			dlg.currentField = m_oOptionValue.currentFieldName
+			dlg.expressions = New ArrayList(m_oOptionValue.shapeLayerExp)
+			If (dlg.ShowDialog() = DialogResult.OK) Then
+				m_oOptionValue.shapeLayerProperty = dlg.layerproperty
+				m_oOptionValue.shapeLayerMode = dlg.layerMode + 1
+				m_oOptionValue.shapeLayerMethod = dlg.layerMethod
+				m_oOptionValue.currentFieldName = dlg.currentField
+				m_oOptionValue.shapeLayerExp = dlg.expressions
+			End If
+		Catch ex As System.Exception
+			Call ErrMsgBox("BtnShapeLayer_Click", ex.Message, My.Resources.IDS_ERR_CAPTION_RUNTIME, _
+			MessageBoxIcon.Exclamation, MessageBoxButtons.OK)
+		End Try
 	End Sub
 
 	Private Sub BtnShapeColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
 	Handles m_BtnColor.Click
+		Try
+			Dim dlg As New DlgShapeColor
+			dlg.existDbf = m_bExistDbf
+			dlg.fieldData = m_arDBFFieldData
+			dlg.color = m_oOptionValue.shapeColor
+			dlg.colorMode = If(m_oOptionValue.shapeColorMode = COLORSETTING_STATUS.COL_CUSTOM, 1, 0)
+			dlg.colorMethod = m_oOptionValue.shapeColorMethod
+			dlg.currentField = m_oOptionValue.currentFieldName
+			dlg.expressions = New ArrayList(m_oOptionValue.shapeColorExp)
+			If (dlg.ShowDialog() = DialogResult.OK) Then
+				m_oOptionValue.shapeColor = dlg.color
+				m_oOptionValue.shapeColorMode = dlg.colorMode + 1
+				m_oOptionValue.shapeColorMethod = dlg.colorMethod
+				m_oOptionValue.currentFieldName = dlg.currentField
+				m_oOptionValue.shapeColorExp = dlg.expressions
+			End If
+		Catch ex As System.Exception
+			Call ErrMsgBox("BtnShapeColor_Click", ex.Message, My.Resources.IDS_ERR_CAPTION_RUNTIME, _
+			MessageBoxIcon.Exclamation, MessageBoxButtons.OK)
+		End Try
 	End Sub
 
 	''' <summary>
