@@ -218,7 +218,7 @@ Public Class LayerMinimumProperty
             End If
             ' szKey must be a full path starting with a root key name, as Registry.GetValue
             ' requires.
-            m_szLayername = CStr(My.Computer.Registry.GetValue(szKey, szRegIdentifier, Nothing))
+            m_szLayername = CStr(My.Computer.Registry.GetValue(szKey, szRegIdentifier, String.Empty))
 
             If Not String.IsNullOrEmpty(szIdentifier) Then
                 szRegIdentifier = szIdentifier & " " & My.Resources.IDS_REG_ENTRY_LAYER_COLORMETHOD
