@@ -1,0 +1,148 @@
+Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports norroTec.SYVAVIA.NorroTec
+Imports norroTec.SYVAVIA.NorroTec.Shapelib
+Imports norroTec.SYVAVIA.WelviDorlib
+Imports R = norroTec.SYVAVIA.My.Resources.Resources
+Imports WinApp = System.Windows.Forms.Application
+
+''' <summary>
+''' The load-options dialog of PDS2A (DlgShpLoadOption), used as a person does: PDS2A opens it,
+''' a script sets its controls and clicks its buttons, and every other window (the host's file
+''' and colour dialogs, the position dialog, message boxes) is answered in turn.
+''' </summary>
+Public Class DialogTests
+
+    Private ReadOnly m_dir As String = NewFolder()
+
+    Public Sub New()
+        Application.DocumentManager.Add("Drawing1.dwg")
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(R.IDS_REG_KEY2, False)
+    End Sub
+
+    ''' <summary>
+    ''' Runs PDS2A. script acts on the options dialog; after posting a click that opens another
+    ''' window (Post) it yields, and goes on once that window is answered. answer handles the other
+    ''' windows and returns True when done; a message box it leaves is closed with OK.
+    ''' Returns the texts of the message boxes.
+    ''' </summary>
+    Private Function RunPds2a(ByVal script As Func(Of DlgShpLoadOption, IEnumerable),
+                              Optional ByVal answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
+        Dim steps As IEnumerator = Nothing
+        Dim failure As Exception = Nothing
+        Dim handler = Function(f As Form) As Boolean
+                          Dim dlg = TryCast(f, DlgShpLoadOption)
+                          If dlg Is Nothing Then
+                              If answer IsNot Nothing AndAlso answer(f) Then Return True
+                              Return DialogDriver.IsMessageBox(f) AndAlso DialogDriver.Click(f, "OK")
+                          End If
+                          If WinApp.OpenForms.Count > 1 Then Return False
+                          Try
+                              If steps Is Nothing Then steps = script(dlg).GetEnumerator()
+                              Return Not steps.MoveNext()
+                          Catch ex As Exception
+                              failure = ex
+                              dlg.Close()
+                              Return True
+                          End Try
+                      End Function
+        Using driver As New DialogDriver(handler)
+            Call New NorroTecCommands().PDS2ACommand()
+            If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+            Return driver.Messages
+        End Using
+    End Function
+
+    ''' <summary>Clicks a button that opens another window, after the current step returns.</summary>
+    Private Shared Sub Post(ByVal button As Button)
+        button.BeginInvoke(New Action(AddressOf button.PerformClick))
+    End Sub
+
+    ''' <summary>Answers the host's open-file dialog with the given file.</summary>
+    Private Shared Function OpenFile(ByVal f As Form, ByVal file As String) As Boolean
+        If f.Name <> "OpenFileDialog" Then Return False
+        DialogDriver.Find(Of TextBox)(f, "txtFileName").Text = file
+        Return DialogDriver.Click(f, "OK")
+    End Function
+
+    ''' <summary>
+    ''' A polygon-M shapefile: a 100 square at (10, 5) and a 20 square at (300, 5); a .dbf with
+    ''' NAME and AREA for rows records unless rows is negative.
+    ''' </summary>
+    Private Function Parcels(ByVal name As String, Optional ByVal rows As Integer = 2,
+                             Optional ByVal type As ShapeType = ShapeType.SHPT_POLYGONM) As String
+        Dim file As String = Path.Combine(m_dir, name & ".shp")
+        WriteShp(file, type, {New Double()()() {Square(10, 5, 100)}, New Double()()() {Square(300, 5, 20)}})
+        If rows >= 0 Then
+            WriteDbf(Path.ChangeExtension(file, "dbf"),
+                     {New Object() {"NAME", FieldType.FTString, 10, 0}, New Object() {"AREA", FieldType.FTInteger, 6, 0}},
+                     Enumerable.Range(1, rows).Select(Function(i) New Object() {"p" & i, i * 10}).ToArray())
+        End If
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub OpeningRestoresSavedOptionsAndLists()
+        Dim a As String = Parcels("a"), b As String = Parcels("b")
+        Dim saved As New ShapeLoadOption
+        saved.mru.Add(a) : saved.mru.Add(b)
+        saved.IsLoadMValueAsAttrib = False
+        saved.mvalueFieldType = FieldType.FTDouble
+        saved.mvalueDec = 3
+        saved.hatchPattern = "BRICK"
+        saved.IsHatchScaleAuto = False
+        saved.hatchScale = 2.5
+        saved.attribNames.Add("AREA")
+        saved.attribMode = 2
+        saved.attdefStyleProperty.height = 1.5
+        saved.IsAttdefColorSameAsShape = True
+        saved.attdefPosition = TextPositionProperty.TextPositionInBoundBlock.TPBB_BR
+        saved.SaveSettings()
+        Dim geometry As New FormPosition With {.width = 700, .height = 520, .left = 30, .top = 40}
+        geometry.RegSave("form")
+        Dim db As Database = HostApplicationServices.WorkingDatabase
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Dim styles As TextStyleTable = tr.GetObject(db.TextStyleTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
+            Dim roman As New TextStyleTableRecord With {.Name = "ROMAN"}
+            styles.Add(roman)
+            tr.AddNewlyCreatedDBObject(roman, True)
+            tr.Commit()
+        End Using
+
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Assert.NotNull(d.Icon)
+                Assert.NotNull(DialogDriver.Find(Of PictureBox)(d, "PictureBox1").Image)
+                Assert.Equal(R.IDS_PRODUCT_NAME_FREE, d.m_LabelProductName.Text)
+                Assert.Equal({700, 520, 30, 40}, {d.Width, d.Height, d.Left, d.Top})
+                Assert.Equal({a, b}, d.m_CmbPath.Items.Cast(Of String))
+                Assert.Equal(a, d.m_CmbPath.Text)
+                Assert.Equal({"a.shp", "PolygonM", "2", "2", "(10,5)", "(320,105)"},
+                             {d.m_LabelShpFilename.Text, d.m_LabelShapeType.Text, d.m_LabelRecord.Text,
+                              d.m_LabelField.Text, d.m_LabelRangeMin.Text, d.m_LabelRangeMax.Text})
+                Assert.False(d.m_CBoxMValue.Checked)
+                Assert.Equal(2, d.m_CmbMValue.SelectedIndex)
+                Assert.Equal(3D, d.m_SpinMValue.Value)
+                Assert.Equal({"ANSI31", "ANSI37", "BRICK", "DOTS", "LINE", "NET", "SOLID"}, d.m_CmbHatch.Items.Cast(Of String))
+                Assert.Equal("BRICK", d.m_CmbHatch.Text)
+                Assert.False(d.m_CBoxHatchScaleAuto.Checked)
+                Assert.True(d.m_EditHatchScale.Enabled)
+                Assert.Equal("2.5", d.m_EditHatchScale.Text)
+                Assert.Equal({"Standard", "ROMAN"}, d.m_CmbAttdefStyle.Items.Cast(Of String))
+                Assert.Equal({"M値", "NAME", "AREA"}, d.m_CListAttrib.Items.Cast(Of String))
+                Assert.Equal({"AREA"}, d.m_CListAttrib.CheckedItems.Cast(Of String))
+                Assert.True(d.m_RadioAttrib3.Checked)
+                Assert.False(d.m_GBoxAttdefProperty.Enabled)
+                Assert.Equal("1.5", d.m_EditAttdefHeight.Text)
+                Assert.True(d.m_CBoxAttdefColor.Checked)
+                Assert.False(d.m_BtnAttdefColor.Enabled)
+                Assert.Equal(New TextPositionProperty().alignStrings.Cast(Of String), d.m_CmbAttdefPos.Items.Cast(Of String))
+                Assert.Equal(R.IDS_ALIGN_BR, d.m_CmbAttdefPos.Text)
+                Assert.Equal({"m_TabPageGeneral", "m_TabPageAttrib", "m_TabPageVersion"},
+                             d.TabControl1.TabPages.Cast(Of TabPage).Select(Function(p) p.Name))
+                d.Cancel_Button.PerformClick()
+            End Function)
+        Assert.Empty(messages)
+    End Sub
+
+End Class
