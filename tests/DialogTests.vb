@@ -145,4 +145,89 @@ Public Class DialogTests
         Assert.Empty(messages)
     End Sub
 
+    ''' <summary>
+    ''' First run: the designer's size (no saved geometry) and default options. Browse reads a new
+    ''' file into the pages, clears the rules, resets the layer and colour modes and takes the
+    ''' default sizes; browsing it again keeps what the person set.
+    ''' </summary>
+    <Fact>
+    Public Sub BrowseReadsNewFileAndKeepsSettingsOfSameFile()
+        Dim file As String = Parcels("parcels")
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Assert.True(d.Width >= d.MinimumSize.Width AndAlso d.Height >= d.MinimumSize.Height)
+                Assert.Empty(d.m_CmbPath.Items)
+                Assert.True(d.m_CBoxMValue.Checked)
+                Assert.Equal("SOLID", d.m_CmbHatch.Text)
+                Assert.True(d.m_CBoxHatchScaleAuto.Checked)
+                d.optionValue.shapeLayerMode = 1
+                d.optionValue.shapeColorMode = 2
+                d.optionValue.shapeLayerExp.Add(New ShapeLayerExpression)
+                Post(d.m_BtnPath)
+                Yield Nothing
+                Assert.Equal({"parcels.shp", "PolygonM", "2", "2", "(10,5)", "(320,105)"},
+                             {d.m_LabelShpFilename.Text, d.m_LabelShapeType.Text, d.m_LabelRecord.Text,
+                              d.m_LabelField.Text, d.m_LabelRangeMin.Text, d.m_LabelRangeMax.Text})
+                Assert.Equal({file}, d.m_CmbPath.Items.Cast(Of String))
+                Assert.Equal({"M値", "NAME", "AREA"}, d.m_CListAttrib.CheckedItems.Cast(Of String))
+                Assert.Empty(d.optionValue.shapeLayerExp)
+                Assert.Equal({0, 0}, {d.optionValue.shapeLayerMode, d.optionValue.shapeColorMode})
+                Assert.Equal({"4", "4"}, {d.m_EditHatchScale.Text, d.m_EditAttdefHeight.Text})
+                Assert.Equal(file, d.optionValue.shpfilename)
+
+                d.m_EditHatchScale.Text = "7"
+                d.optionValue.shapeLayerMode = 1
+                Post(d.m_BtnPath)
+                Yield Nothing
+                Assert.Equal("7", d.m_EditHatchScale.Text)
+                Assert.Equal(1, d.optionValue.shapeLayerMode)
+                d.Cancel_Button.PerformClick()
+            End Function,
+            Function(f) OpenFile(f, file))
+        Assert.Empty(messages)
+    End Sub
+
+    ''' <summary>
+    ''' Files Browse can't take are told of and leave the pages as they were; without a .dbf, No
+    ''' rejects the file and Yes takes its shapes only.
+    ''' </summary>
+    <Fact>
+    Public Sub BrowseRejectsFilesItCannotRead()
+        Dim noShx As String = Parcels("noshx")
+        IO.File.Delete(Path.ChangeExtension(noShx, "shx"))
+        Dim noDbf As String = Parcels("nodbf", rows:=-1)
+        Dim discord As String = Parcels("discord", rows:=1)
+        Dim nullType As String = Path.Combine(m_dir, "null.shp")
+        WriteShp(nullType, ShapeType.SHPT_NULL, {})
+        Dim multipatch As String = Parcels("multipatch", type:=ShapeType.SHPT_MULTIPATCH)
+        Dim chosen As String = Nothing, reply As String = Nothing
+        Dim answer = Function(f As Form) As Boolean
+                         If DialogDriver.IsMessageBox(f) AndAlso reply IsNot Nothing Then Return DialogDriver.Click(f, reply)
+                         Return OpenFile(f, chosen)
+                     End Function
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                For Each file As String In {noShx, noDbf, discord, nullType, multipatch}
+                    chosen = file
+                    reply = If(file Is noDbf, "No", Nothing)
+                    Post(d.m_BtnPath)
+                    Yield Nothing
+                    Assert.Empty(d.m_CmbPath.Items)
+                    Assert.Equal("", d.m_LabelShpFilename.Text)
+                Next
+                chosen = noDbf
+                reply = "Yes"
+                Post(d.m_BtnPath)
+                Yield Nothing
+                Assert.Equal("nodbf.shp", d.m_LabelShpFilename.Text)
+                Assert.Equal(R.IDS_INFO_ZERO_FIELD, d.m_LabelField.Text)
+                Assert.Empty(d.m_CListAttrib.Items.Cast(Of String).Where(Function(s) s <> "M値"))
+                Assert.False(d.m_CBoxLoadAttrib.Enabled)
+                d.Cancel_Button.PerformClick()
+            End Function, answer)
+        Dim dbfMsg As String = String.Format(R.IDS_INFO_NOTHING_DBF, "nodbf.dbf")
+        Assert.Equal({String.Format(R.IDS_INFO_NOTHING_SHX, "noshx.shx"), dbfMsg, R.IDS_ERR_DISCORD_NUM,
+                      R.IDS_ERR_SHAPETYPE_NULL, R.IDS_ERR_SHAPETYPE_MULTIPATCH, dbfMsg}, messages)
+    End Sub
+
 End Class

@@ -27,7 +27,7 @@ Partial Public Class DlgShpLoadOption
 			regform.RegLoad("form")
 			' A negative saved width or height skips the restore and keeps the designer size and
 			' position.
-			If (0 <= regform.width And 0 <= regform.height) Then
+			If (0 < regform.width And 0 < regform.height) Then
 				Me.Height = regform.height
 				Me.Width = regform.width
 				Me.Left = regform.left
