@@ -223,7 +223,7 @@ Partial Public Class DlgShpLoadOption
 				' case-only difference is not treated as a new file. Only a new file resets the
 				' shape layer and colour modes and takes new defaults from its extents.
 				If Not path_new = path_old Then
-					m_oOptionValue.shpfilename = m_CmbPath.Text
+					m_oOptionValue.shpfilename = path
 					m_oOptionValue.ClearExp()
 					m_oOptionValue.shapeLayerMode = 0
 					m_oOptionValue.shapeColorMode = 0
