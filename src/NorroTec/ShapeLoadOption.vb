@@ -720,6 +720,8 @@ Public Class ShapeLoadOption
                 regChild = reg.OpenSubKey(My.Resources.IDS_REG_ENTRY_MRU)
                 If regChild IsNot Nothing Then
                     keys = regChild.GetValueNames
+                    ' The names come in no set order under Mono; by number, "0" (the newest) is first.
+                    Array.Sort(keys, Function(x, y) Val(x).CompareTo(Val(y)))
                     For Each szKey In keys
                         ' Value names are taken in the order GetValueNames returns them. Empty or
                         ' missing values are skipped rather than kept as blank entries.
