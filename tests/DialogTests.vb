@@ -58,6 +58,13 @@ Public Class DialogTests
         button.BeginInvoke(New Action(AddressOf button.PerformClick))
     End Sub
 
+    ''' <summary>Picks an entry of a combo box's list, as a click on it does.</summary>
+    Private Shared Sub Choose(ByVal combo As ComboBox, ByVal index As Integer)
+        combo.SelectedIndex = index
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(combo, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Answers the host's open-file dialog with the given file.</summary>
     Private Shared Function OpenFile(ByVal f As Form, ByVal file As String) As Boolean
         If f.Name <> "OpenFileDialog" Then Return False
@@ -228,6 +235,46 @@ Public Class DialogTests
         Dim dbfMsg As String = String.Format(R.IDS_INFO_NOTHING_DBF, "nodbf.dbf")
         Assert.Equal({String.Format(R.IDS_INFO_NOTHING_SHX, "noshx.shx"), dbfMsg, R.IDS_ERR_DISCORD_NUM,
                       R.IDS_ERR_SHAPETYPE_NULL, R.IDS_ERR_SHAPETYPE_MULTIPATCH, dbfMsg}, messages)
+    End Sub
+
+    ''' <summary>
+    ''' The history lists the saved files newest first (here the newest can't be read, so the page
+    ''' stays empty and the list full). A new file on a full history keeps the seven newest; choosing
+    ''' an entry does what Browse does and moves it to the top.
+    ''' </summary>
+    <Fact>
+    Public Sub HistoryKeepsTheNewestFirstAndChoosesAFile()
+        Dim saved As New ShapeLoadOption
+        Dim files As String() = Enumerable.Range(0, 8).Select(Function(i) Parcels("h" & i, rows:=If(i = 0, 1, 2))).ToArray()
+        For Each file As String In files
+            saved.mru.Add(file)
+        Next
+        saved.SaveSettings()
+        Dim newFile As String = Parcels("new")
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Assert.Equal(files, d.m_CmbPath.Items.Cast(Of String))
+                Post(d.m_BtnPath)
+                Yield Nothing
+                Assert.Equal("new.shp", d.m_LabelShpFilename.Text)
+                Assert.Equal({newFile}.Concat(files.Take(6)), d.m_CmbPath.Items.Cast(Of String))
+
+                d.m_EditHatchScale.Text = "9"
+                d.optionValue.shapeLayerMode = 1
+                d.optionValue.shapeLayerExp.Add(New ShapeLayerExpression)
+                Choose(d.m_CmbPath, 4)
+                Assert.Equal({files(3), newFile, files(0), files(1), files(2), files(4), files(5)}, d.m_CmbPath.Items.Cast(Of String))
+                Assert.Equal(files(3), d.m_CmbPath.Text)
+                Assert.Equal("h3.shp", d.m_LabelShpFilename.Text)
+                Assert.Equal({"M値", "NAME", "AREA"}, d.m_CListAttrib.CheckedItems.Cast(Of String))
+                Assert.Equal("4", d.m_EditHatchScale.Text)
+                Assert.Equal(0, d.optionValue.shapeLayerMode)
+                Assert.Empty(d.optionValue.shapeLayerExp)
+                Assert.Equal(files(3), d.optionValue.shpfilename)
+                d.Cancel_Button.PerformClick()
+            End Function,
+            Function(f) OpenFile(f, newFile))
+        Assert.Equal({R.IDS_ERR_DISCORD_NUM}, messages)
     End Sub
 
 End Class

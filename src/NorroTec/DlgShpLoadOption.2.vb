@@ -204,7 +204,7 @@ Partial Public Class DlgShpLoadOption
             m_CmbPath.SelectedIndex = nFind
 
             ' 直過去7世代までPathコンボボックスに選択されたファイル名を残し、8世代目よりも古いファイル名を削除する
-            For i As Integer = 7 To m_CmbPath.Items.Count - 1
+            For i As Integer = m_CmbPath.Items.Count - 1 To 7 Step -1
                 ' Items 0 through 6 are the seven most recent paths; anything from index 7 on is
                 ' dropped.
                 m_CmbPath.Items.RemoveAt(i)
