@@ -42,7 +42,8 @@ Public Class DialogTests
                               Return Not steps.MoveNext()
                           Catch ex As Exception
                               failure = ex
-                              dlg.Close()
+                              dlg.AutoValidate = AutoValidate.Disable
+                              Post(dlg, AddressOf dlg.Close)
                               Return True
                           End Try
                       End Function
@@ -53,9 +54,20 @@ Public Class DialogTests
         End Using
     End Function
 
-    ''' <summary>Clicks a button that opens another window, after the current step returns.</summary>
+    ''' <summary>Does what opens another window (a click, a move of the focus) after the current step returns.</summary>
+    Private Shared Sub Post(ByVal control As Control, ByVal act As Action)
+        control.BeginInvoke(act)
+    End Sub
+
     Private Shared Sub Post(ByVal button As Button)
-        button.BeginInvoke(New Action(AddressOf button.PerformClick))
+        Post(button, AddressOf button.PerformClick)
+    End Sub
+
+    ''' <summary>Opens PDS2A on a saved history holding the given file.</summary>
+    Private Shared Sub SaveHistory(ByVal file As String)
+        Dim saved As New ShapeLoadOption
+        saved.mru.Add(file)
+        saved.SaveSettings()
     End Sub
 
     ''' <summary>Picks an entry of a combo box's list, as a click on it does.</summary>
@@ -275,6 +287,64 @@ Public Class DialogTests
             End Function,
             Function(f) OpenFile(f, newFile))
         Assert.Equal({R.IDS_ERR_DISCORD_NUM}, messages)
+    End Sub
+
+    ''' <summary>
+    ''' The M-value check box enables the type and ticks the "M値" entry of the attribute list, and
+    ''' the entry the check box; the decimals spin is on for the real type only.
+    ''' </summary>
+    <Fact>
+    Public Sub MValueCheckBoxTypeAndListEntryFollowEachOther()
+        SaveHistory(Parcels("m"))
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Assert.True(d.m_GBoxMValue.Enabled)
+                Assert.Equal({True, True, False}, {d.m_CBoxMValue.Checked, d.m_CmbMValue.Enabled, d.m_SpinMValue.Enabled})
+                Assert.Equal(CheckState.Checked, d.m_CListAttrib.GetItemCheckState(0))
+                d.m_CmbMValue.SelectedIndex = 2
+                Assert.True(d.m_SpinMValue.Enabled)
+                d.m_CmbMValue.SelectedIndex = 0
+                Assert.False(d.m_SpinMValue.Enabled)
+                d.m_CmbMValue.SelectedIndex = 2
+                d.m_CBoxMValue.Checked = False
+                Assert.Equal({False, False}, {d.m_CmbMValue.Enabled, d.m_SpinMValue.Enabled})
+                Assert.Equal(CheckState.Unchecked, d.m_CListAttrib.GetItemCheckState(0))
+                d.m_CListAttrib.SetItemChecked(0, True)
+                Assert.Equal({True, True, True}, {d.m_CBoxMValue.Checked, d.m_CmbMValue.Enabled, d.m_SpinMValue.Enabled})
+                d.Cancel_Button.PerformClick()
+            End Function)
+        Assert.Empty(messages)
+    End Sub
+
+    ''' <summary>
+    ''' The auto check box turns the hatch scale box off; leaving the scale or the attribute height
+    ''' box with text that is not a positive number is refused (IDS_ERR_DOUBLE) and keeps the focus.
+    ''' </summary>
+    <Fact>
+    Public Sub HatchScaleAndHeightTakePositiveNumbersOnly()
+        SaveHistory(Parcels("hatch"))
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Assert.False(d.m_EditHatchScale.Enabled)
+                d.m_CBoxHatchScaleAuto.Checked = False
+                Assert.True(d.m_EditHatchScale.Enabled)
+                For Each boxAndNext In {({d.m_EditHatchScale, d.m_CmbHatch, d.m_TabPageGeneral}),
+                                        ({d.m_EditAttdefHeight, d.m_CmbAttdefStyle, d.m_TabPageAttrib})}
+                    Dim box As Control = boxAndNext(0), nextControl As Control = boxAndNext(1)
+                    d.TabControl1.SelectedTab = boxAndNext(2)
+                    For Each typed As String In {"abc", "0", "2.5"}
+                        box.Focus()
+                        box.Text = typed
+                        Post(d, Sub() nextControl.Focus())
+                        Yield Nothing
+                        Assert.Equal(typed <> "2.5", d.ActiveControl Is box)
+                    Next
+                Next
+                d.m_CBoxHatchScaleAuto.Checked = True
+                Assert.False(d.m_EditHatchScale.Enabled)
+                d.Cancel_Button.PerformClick()
+            End Function)
+        Assert.Equal(Enumerable.Repeat(R.IDS_ERR_DOUBLE, 4), messages)
     End Sub
 
 End Class
