@@ -70,6 +70,12 @@ Public Class DialogTests
         saved.SaveSettings()
     End Sub
 
+    ''' <summary>Clicks a check box (it has no PerformClick).</summary>
+    Private Shared Sub Click(ByVal box As CheckBox)
+        GetType(CheckBox).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(box, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Picks an entry of a combo box's list, as a click on it does.</summary>
     Private Shared Sub Choose(ByVal combo As ComboBox, ByVal index As Integer)
         combo.SelectedIndex = index
@@ -306,7 +312,7 @@ Public Class DialogTests
                 d.m_CmbMValue.SelectedIndex = 0
                 Assert.False(d.m_SpinMValue.Enabled)
                 d.m_CmbMValue.SelectedIndex = 2
-                d.m_CBoxMValue.Checked = False
+                Click(d.m_CBoxMValue)
                 Assert.Equal({False, False}, {d.m_CmbMValue.Enabled, d.m_SpinMValue.Enabled})
                 Assert.Equal(CheckState.Unchecked, d.m_CListAttrib.GetItemCheckState(0))
                 d.m_CListAttrib.SetItemChecked(0, True)
@@ -326,7 +332,7 @@ Public Class DialogTests
         Dim messages = RunPds2a(
             Iterator Function(d As DlgShpLoadOption) As IEnumerable
                 Assert.False(d.m_EditHatchScale.Enabled)
-                d.m_CBoxHatchScaleAuto.Checked = False
+                Click(d.m_CBoxHatchScaleAuto)
                 Assert.True(d.m_EditHatchScale.Enabled)
                 For Each boxAndNext In {({d.m_EditHatchScale, d.m_CmbHatch, d.m_TabPageGeneral}),
                                         ({d.m_EditAttdefHeight, d.m_CmbAttdefStyle, d.m_TabPageAttrib})}
@@ -340,11 +346,79 @@ Public Class DialogTests
                         Assert.Equal(typed <> "2.5", d.ActiveControl Is box)
                     Next
                 Next
-                d.m_CBoxHatchScaleAuto.Checked = True
+                Click(d.m_CBoxHatchScaleAuto)
                 Assert.False(d.m_EditHatchScale.Enabled)
                 d.Cancel_Button.PerformClick()
             End Function)
         Assert.Equal(Enumerable.Repeat(R.IDS_ERR_DOUBLE, 4), messages)
+    End Sub
+
+    ''' <summary>
+    ''' The attribute page: the load check box and the mode radios turn its parts on and off; the
+    ''' host's colour dialog sets the swatch unless "same as shape"; the position dialog opens on
+    ''' the combo's position and the options' alignment and stacking, and brings them back. OK keeps
+    ''' all of it in the options.
+    ''' </summary>
+    <Fact>
+    Public Sub AttributesPageSetsHowFieldsAreWritten()
+        SaveHistory(Parcels("attr"))
+        Dim positionOpenedWith As String() = Nothing
+        Dim answer = Function(f As Form) As Boolean
+                         Select Case f.Name
+                             Case "ColorDialog"
+                                 DialogDriver.Find(Of NumericUpDown)(f, "numColorIndex").Value = 1
+                             Case "DlgTextPosition"
+                                 Dim radios = DialogDriver.AllControls(f).OfType(Of RadioButton)()
+                                 positionOpenedWith = radios.Where(Function(r) r.Checked).Select(Function(r) r.Name).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray()
+                                 For Each name As String In {"m_RadioBelowRight", "m_RadioHRight", "m_RadioVBelow", "m_RadioHorizontal"}
+                                     radios.First(Function(r) r.Name = name).Checked = True
+                                 Next
+                             Case Else
+                                 Return False
+                         End Select
+                         Return DialogDriver.Click(f, "OK")
+                     End Function
+        Dim options As ShapeLoadOption = Nothing, names As String() = Nothing
+        RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                d.TabControl1.SelectedTab = d.m_TabPageAttrib
+                Click(d.m_CBoxLoadAttrib)
+                Assert.Equal({False, False}, {d.m_CListAttrib.Enabled, d.m_GBoxAttribMode.Enabled})
+                Click(d.m_CBoxLoadAttrib)
+                Assert.Equal({True, True}, {d.m_CListAttrib.Enabled, d.m_GBoxAttribMode.Enabled})
+                d.m_RadioAttrib2.PerformClick()
+                Assert.False(d.m_GBoxAttdefProperty.Enabled)
+                d.m_RadioAttrib1.PerformClick()
+                Assert.True(d.m_GBoxAttdefProperty.Enabled)
+                d.m_CListAttrib.SetItemChecked(1, True)
+                d.m_CmbAttdefStyle.SelectedIndex = 0
+                d.m_EditAttdefHeight.Text = "3"
+                Post(d.m_BtnAttdefColor)
+                Yield Nothing
+                Assert.Equal(Drawing.Color.Red.ToArgb(), d.m_PBoxAttdefColor.BackColor.ToArgb())
+                Click(d.m_CBoxAttdefColor)
+                Assert.False(d.m_BtnAttdefColor.Enabled)
+                Click(d.m_CBoxAttdefColor)
+                Assert.True(d.m_BtnAttdefColor.Enabled)
+                d.m_CmbAttdefPos.SelectedIndex = 0
+                Post(d.m_BtnAttribPos)
+                Yield Nothing
+                Assert.Equal(R.IDS_ALIGN_BR, d.m_CmbAttdefPos.Text)
+                d.OK_Button.PerformClick()
+                options = d.optionValue
+                names = options.attribNames.Cast(Of String).ToArray()
+            End Function, answer)
+        Assert.Equal({"m_RadioHCenter", "m_RadioTopLeft", "m_RadioVMiddle", "m_RadioVertical"}, positionOpenedWith)
+        Assert.Equal({"NAME"}, names)
+        Assert.Equal({True, False}, {options.IsLoadAttrib, options.IsAttdefColorSameAsShape})
+        Assert.Equal(0, options.attribMode)
+        Assert.Equal("Standard", options.attdefStyleProperty.stylename)
+        Assert.Equal(3.0, options.attdefStyleProperty.height)
+        Assert.Equal(1, options.attdefStyleProperty.color.ColorIndex)
+        Assert.Equal(TextPositionProperty.TextPositionInBoundBlock.TPBB_BR, options.attdefPosition)
+        Assert.Equal(TextPositionProperty.MultiTextStack.MTS_HORZ, options.attdefStack)
+        Assert.Equal(TextHorizontalMode.TextRight, options.attdefStyleProperty.horizontalmode)
+        Assert.Equal(TextVerticalMode.TextBottom, options.attdefStyleProperty.verticalmode)
     End Sub
 
 End Class
