@@ -421,4 +421,71 @@ Public Class DialogTests
         Assert.Equal(TextVerticalMode.TextBottom, options.attdefStyleProperty.verticalmode)
     End Sub
 
+    Private Shared Function ModelSpaceCount() As Integer
+        Dim db As Database = HostApplicationServices.WorkingDatabase
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Dim bt As BlockTable = tr.GetObject(db.BlockTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+            Dim ms As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+            Return ms.Cast(Of ObjectId).Count()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' OK keeps every page in the options, the dialog's geometry and tab; PDS2A saves them and loads
+    ''' the file, and the next PDS2A shows them again. Cancel there saves and loads nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub OkSavesEveryPageForTheNextPds2aAndCancelNothing()
+        Dim file As String = Parcels("ok")
+        SaveHistory(file)
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Click(d.m_CBoxMValue)
+                d.m_CmbMValue.SelectedIndex = 1
+                d.m_SpinMValue.Value = 2
+                d.m_CmbHatch.SelectedItem = "DOTS"
+                Click(d.m_CBoxHatchScaleAuto)
+                d.m_EditHatchScale.Text = "3"
+                d.TabControl1.SelectedTab = d.m_TabPageAttrib
+                d.m_CListAttrib.SetItemChecked(2, True)
+                d.m_RadioAttrib2.PerformClick()
+                d.m_EditAttdefHeight.Text = "2"
+                Click(d.m_CBoxAttdefColor)
+                d.SetBounds(50, 60, 720, 540)
+                d.OK_Button.PerformClick()
+            End Function)
+        Assert.Empty(messages)
+        Dim saved As New ShapeLoadOption
+        Assert.True(saved.LoadSettings())
+        Assert.Equal({file}, saved.mru.Cast(Of String))
+        Assert.Equal({False, False, True}, {saved.IsLoadMValueAsAttrib, saved.IsHatchScaleAuto, saved.IsAttdefColorSameAsShape})
+        Assert.Equal(FieldType.FTInteger, saved.mvalueFieldType)
+        Assert.Equal({2, 1}, {saved.mvalueDec, saved.attribMode})
+        Assert.Equal("DOTS", saved.hatchPattern)
+        Assert.Equal({3.0, 2.0}, {saved.hatchScale, saved.attdefStyleProperty.height})
+        Assert.Equal({"AREA"}, saved.attribNames.Cast(Of String))
+        Dim geometry As New FormPosition
+        geometry.RegLoad("form")
+        Assert.Equal({720, 540, 50, 60}, {geometry.width, geometry.height, geometry.left, geometry.top})
+        Assert.Equal(1, Microsoft.Win32.Registry.GetValue(R.IDS_REG_KEY, R.IDS_REG_ENTRY_TAB_INDEX, -1))
+        Dim loaded As Integer = ModelSpaceCount()
+        Assert.True(loaded > 0)
+
+        messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Assert.Equal(New Drawing.Rectangle(50, 60, 720, 540), d.Bounds)
+                Assert.Equal({False, False, True}, {d.m_CBoxMValue.Checked, d.m_CBoxHatchScaleAuto.Checked, d.m_CBoxAttdefColor.Checked})
+                Assert.Equal({1, 2}, {d.m_CmbMValue.SelectedIndex, CInt(d.m_SpinMValue.Value)})
+                Assert.Equal({"DOTS", "3", "2"}, {d.m_CmbHatch.Text, d.m_EditHatchScale.Text, d.m_EditAttdefHeight.Text})
+                Assert.Equal({"AREA"}, d.m_CListAttrib.CheckedItems.Cast(Of String))
+                Assert.True(d.m_RadioAttrib2.Checked)
+                d.m_CmbHatch.SelectedItem = "NET"
+                d.Cancel_Button.PerformClick()
+            End Function)
+        Assert.Empty(messages)
+        Assert.True(saved.LoadSettings())
+        Assert.Equal("DOTS", saved.hatchPattern)
+        Assert.Equal(loaded, ModelSpaceCount())
+    End Sub
+
 End Class
