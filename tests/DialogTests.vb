@@ -63,7 +63,7 @@ Public Class DialogTests
         Post(button, AddressOf button.PerformClick)
     End Sub
 
-    ''' <summary>Opens PDS2A on a saved history holding the given file.</summary>
+    ''' <summary>Saves options whose history holds only the given file, so PDS2A opens on it.</summary>
     Private Shared Sub SaveHistory(ByVal file As String)
         Dim saved As New ShapeLoadOption
         saved.mru.Add(file)
@@ -106,6 +106,10 @@ Public Class DialogTests
         Return file
     End Function
 
+    ''' <summary>
+    ''' Opening shows the placeholder resources, the geometry and options saved by the last OK, the
+    ''' host's hatch patterns, the drawing's text styles, the alignment labels and the history.
+    ''' </summary>
     <Fact>
     Public Sub OpeningRestoresSavedOptionsAndLists()
         Dim a As String = Parcels("a"), b As String = Parcels("b")
