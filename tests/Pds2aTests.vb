@@ -19,10 +19,8 @@ Public Class Pds2aTests
     Public Sub New()
         My.Computer.Registry.CurrentUser.DeleteSubKeyTree(R.IDS_REG_KEY2, False)
         Application.DocumentManager.Add("Drawing1.dwg")
-        ' Default options and a dialog size as an earlier OK saved them (with no size saved the
-        ' dialog opens at 0 x 0).
+        ' Default options as an earlier OK saved them.
         Call New ShapeLoadOption().SaveSettings()
-        Call New norroTec.SYVAVIA.WelviDorlib.FormPosition With {.width = 700, .height = 520, .left = 30, .top = 40}.RegSave("form")
         norroTec.SYVAVIA.Acadlib.AcadApi.RegApp(R.IDS_APPNAME_ACAD)
     End Sub
 

@@ -318,8 +318,6 @@ Public Class RuleTests
     ''' </summary>
     <Fact>
     Public Sub Pds2aDrawsByRangeRules()
-        ' A dialog size as an earlier OK saved it (with none saved the dialog opens at 0 x 0).
-        Call New norroTec.SYVAVIA.WelviDorlib.FormPosition With {.width = 700, .height = 520, .left = 30, .top = 40}.RegSave("form")
         Dim messages = Answer(
             Sub() Call New NorroTecCommands().PDS2ACommand(),
             Sub(f)
