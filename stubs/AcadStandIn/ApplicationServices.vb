@@ -131,12 +131,6 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             End Get
         End Property
 
-        ''' <summary>Stand-in getter: True after CloseAndDiscard.</summary>
-        Public ReadOnly Property IsClosed() As Boolean
-            Get
-                Return m_closed
-            End Get
-        End Property
 
         ''' <summary>Closes the document without saving; raises DocumentManager.DocumentDestroyed.</summary>
         Public Sub CloseAndDiscard()

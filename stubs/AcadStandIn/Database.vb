@@ -478,11 +478,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        Public ReadOnly Property NumberOfActiveTransactions() As Integer
-            Get
-                Return m_stack.Count
-            End Get
-        End Property
 
         Friend ReadOnly Property Database() As Database
             Get
@@ -505,7 +500,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Private ReadOnly m_tm As TransactionManager
         Private m_ended As Boolean
-        Private m_committed As Boolean
         Private ReadOnly m_newObjects As New List(Of DBObject)
 
         Friend Sub New(ByVal tm As TransactionManager)
@@ -536,7 +530,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Sub Commit()
             If m_ended Then Throw Fail(Runtime.ErrorStatus.NotApplicable, "transaction has ended")
-            m_committed = True
             m_ended = True
             m_tm.EndTransaction(Me)
         End Sub
@@ -547,12 +540,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             m_tm.EndTransaction(Me)
         End Sub
 
-        ''' <summary>Stand-in getter: True after Commit.</summary>
-        Public ReadOnly Property IsCommitted() As Boolean
-            Get
-                Return m_committed
-            End Get
-        End Property
 
         Protected Overrides Function ReleaseOnDispose() As Boolean
             Abort()
@@ -724,25 +711,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        ''' <summary>Stand-in getter: how many objects the database holds (erased ones included).</summary>
-        Public ReadOnly Property ObjectCount() As Integer
-            Get
-                Return m_objects.Count
-            End Get
-        End Property
     End Class
 
-    ''' <summary>One "*NAME,description" + "A,dash,..." entry of a .lin file.</summary>
+    ''' <summary>One "*NAME,description" entry of a .lin file (its dash line is not needed).</summary>
     Friend Class LinetypeDefinition
         Friend Name As String
         Friend Description As String = ""
-        Friend Dashes As New List(Of Double)
 
         Friend Function ToRecord() As LinetypeTableRecord
             Dim r As New LinetypeTableRecord()
             r.Name = Name
             r.AsciiDescription = Description
-            r.SetDashes(Dashes)
             Return r
         End Function
 
@@ -758,13 +737,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     cur.Name = parts(0).Trim()
                     If parts.Length > 1 Then cur.Description = parts(1).Trim()
                     result.Add(cur)
-                ElseIf cur IsNot Nothing AndAlso (line.StartsWith("A,") OrElse line.StartsWith("a,")) Then
-                    For Each item As String In line.Substring(2).Split(","c)
-                        Dim d As Double
-                        If Double.TryParse(item.Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, d) Then
-                            cur.Dashes.Add(d)
-                        End If
-                    Next
                 End If
             Next
             Return result
@@ -819,7 +791,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
 
         ''' <summary>Stand-in getter: the folders FindFile searches, in order.</summary>
-        Public Shared Function SearchFolders() As List(Of String)
+        Private Shared Function SearchFolders() As List(Of String)
             Dim dirs As New List(Of String)
             Dim asm As Reflection.Assembly = GetType(HostApplicationServices).Assembly
             Dim bases As New List(Of String)

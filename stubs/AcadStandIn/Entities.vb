@@ -288,7 +288,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Private m_type As Poly2dType
         Private m_points As New List(Of Point3d)
-        Private m_bulges As New List(Of Double)
         Private m_elevation As Double
         Private m_closed As Boolean
         Private m_startWidth, m_endWidth As Double
@@ -307,11 +306,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             For Each p As Point3d In vertices
                 m_points.Add(p)
             Next
-            If bulges IsNot Nothing Then
-                For Each b As Double In bulges
-                    m_bulges.Add(b)
-                Next
-            End If
             m_elevation = elevation
             m_closed = closed
             m_startWidth = startWidth
@@ -365,16 +359,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
-        ''' <summary>Stand-in getter: a copy of the bulges (empty when none were given).</summary>
-        Public ReadOnly Property Bulges() As DoubleCollection
-            Get
-                Dim c As New DoubleCollection()
-                For Each b As Double In m_bulges
-                    c.Add(b)
-                Next
-                Return c
-            End Get
-        End Property
 
         Public Overrides ReadOnly Property GeometricExtents() As Extents3d
             Get
@@ -384,7 +368,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Protected Overrides Sub CopyAfterClone()
             m_points = New List(Of Point3d)(m_points)
-            m_bulges = New List(Of Double)(m_bulges)
         End Sub
 
         Friend Overrides Sub AppendListLines(ByVal lines As List(Of String))

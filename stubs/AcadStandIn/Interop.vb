@@ -149,7 +149,6 @@ Namespace Autodesk.AutoCAD.Interop
 
         Private ReadOnly m_name As String
         Private m_onMenuBar As Boolean
-        Private m_menuBarIndex As Integer = -1
 
         Friend Sub New(ByVal name As String)
             m_name = name
@@ -175,7 +174,6 @@ Namespace Autodesk.AutoCAD.Interop
         ''' <summary>Puts the menu on the menu bar at index (the stand-in records it).</summary>
         Public Sub InsertInMenuBar(ByVal index As Object)
             m_onMenuBar = True
-            m_menuBarIndex = If(index Is Nothing, 0, CInt(index))
         End Sub
 
         ''' <summary>True after InsertInMenuBar.</summary>
@@ -185,12 +183,6 @@ Namespace Autodesk.AutoCAD.Interop
             End Get
         End Property
 
-        ''' <summary>Stand-in getter: the index given to InsertInMenuBar (-1 before).</summary>
-        Public ReadOnly Property MenuBarIndex() As Integer
-            Get
-                Return m_menuBarIndex
-            End Get
-        End Property
     End Class
 
     Public Class AcadPopupMenuItem

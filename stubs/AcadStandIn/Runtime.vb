@@ -134,63 +134,27 @@ Namespace Autodesk.AutoCAD.Runtime
         End Property
     End Class
 
-    ''' <summary>
-    ''' Progress display. The stand-in keeps the counts only (no output): Limit, Position and
-    ''' Message can be read back.
-    ''' </summary>
+    ''' <summary>Progress display: no screen, so every call does nothing.</summary>
     Public Class ProgressMeter
         Implements IDisposable
-
-        Private m_limit As Integer
-        Private m_pos As Integer
-        Private m_msg As String = ""
-        Private m_running As Boolean
 
         Public Sub New()
         End Sub
 
         Public Sub SetLimit(ByVal max As Integer)
-            m_limit = max
         End Sub
 
         Public Sub Start(ByVal message As String)
-            m_msg = message
-            m_pos = 0
-            m_running = True
         End Sub
 
         Public Sub MeterProgress()
-            If m_running Then m_pos += 1
         End Sub
 
         Public Sub [Stop]()
-            m_running = False
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            m_running = False
         End Sub
-
-        ''' <summary>Stand-in getter: the limit set by SetLimit.</summary>
-        Public ReadOnly Property Limit() As Integer
-            Get
-                Return m_limit
-            End Get
-        End Property
-
-        ''' <summary>Stand-in getter: MeterProgress calls since Start.</summary>
-        Public ReadOnly Property Position() As Integer
-            Get
-                Return m_pos
-            End Get
-        End Property
-
-        ''' <summary>Stand-in getter: the message given to Start.</summary>
-        Public ReadOnly Property Message() As String
-            Get
-                Return m_msg
-            End Get
-        End Property
     End Class
 
 End Namespace

@@ -328,12 +328,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
     End Class
 
-    ''' <summary>A linetype: description and dash lengths (positive dash, negative gap, 0 dot).</summary>
+    ''' <summary>A linetype with its description.</summary>
     Public Class LinetypeTableRecord
         Inherits SymbolTableRecord
 
         Private m_desc As String = ""
-        Private m_dashes As New List(Of Double)
 
         Public Sub New()
         End Sub
@@ -347,30 +346,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Set
         End Property
 
-        Public ReadOnly Property NumDashes() As Integer
-            Get
-                Return m_dashes.Count
-            End Get
-        End Property
 
-        Public Function DashLengthAt(ByVal index As Integer) As Double
-            Return m_dashes(index)
-        End Function
 
-        ''' <summary>Sum of the absolute dash lengths.</summary>
-        Public ReadOnly Property PatternLength() As Double
-            Get
-                Return m_dashes.Sum(Function(d) Math.Abs(d))
-            End Get
-        End Property
 
-        Friend Sub SetDashes(ByVal dashes As IEnumerable(Of Double))
-            m_dashes = New List(Of Double)(dashes)
-        End Sub
-
-        Protected Overrides Sub CopyAfterClone()
-            m_dashes = New List(Of Double)(m_dashes)
-        End Sub
     End Class
 
     ''' <summary>
