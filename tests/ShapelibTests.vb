@@ -34,8 +34,8 @@ Public Class ShapelibTests
         WriteShp(file, ShapeType.SHPT_POLYGON, {New Double()()() {Square(0, 0, 10)}, New Double()()() {Square(20, 5, 4)}})
         WriteDbf(Path.ChangeExtension(file, "dbf"),
                  {New Object() {"NAME", FieldType.FTString, 10, 0}, New Object() {"LANES", FieldType.FTInteger, 4, 0},
-                  New Object() {"EMPTY", FieldType.FTInteger, 4, 0}},
-                 {New Object() {"main", 2, Nothing}, New Object() {"side", 1, Nothing}})
+                  New Object() {"EMPTY", FieldType.FTInteger, 4, 0}, New Object() {"BUILT", FieldType.FTDate, 8, 0}},
+                 {New Object() {"main", 2, Nothing, "19990401"}, New Object() {"side", 1, Nothing, "20201231"}})
 
         Dim n As Integer, type As ShapeType, typeName As String = Nothing
         Dim min(3), max(3) As Double
@@ -48,10 +48,11 @@ Public Class ShapelibTests
         Dim fields As New ArrayList
         Dim nField, nRecord As Integer
         Assert.True(ReadDBFFile(Path.ChangeExtension(file, "dbf"), fields, nField, nRecord))
-        Assert.Equal(3, nField)
+        Assert.Equal(4, nField)
         Assert.Equal(2, nRecord)
-        ' A field with no usable value is left out.
-        Assert.Equal({"NAME", "LANES"}, fields.Cast(Of DBFFieldData).Select(Function(f) f.field.name))
+        ' A field with no usable value is left out; a date field is read as one.
+        Assert.Equal({"NAME", "LANES", "BUILT"}, fields.Cast(Of DBFFieldData).Select(Function(f) f.field.name))
+        Assert.Equal(FieldType.FTDate, CType(fields(2), DBFFieldData).field.type)
         Assert.Equal({"main", "side"}, CType(fields(0), DBFFieldData).value.Cast(Of String))
         Assert.Equal(FieldType.FTInteger, CType(fields(1), DBFFieldData).field.type)
     End Sub

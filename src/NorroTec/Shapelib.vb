@@ -164,8 +164,8 @@ Namespace NorroTec
             FTInteger     'field is an integer, and should be represented as a 32bit signed integer
             FTDouble     'field is a double, and should be represented as double in platform independent for (no support for 10byte long IEEE's though)
             FTLogical     'field is boolean, and should be represented as char in binary format.  'T','t','F','f' or ' ' are evaluated as 'true'. All others are false. No value is treated as NULL
+            FTDate        'shapelib gives 4 to a date field ('D')
             FTInvalid
-            FTDate
         End Enum
 
         ''' <summary>
