@@ -231,17 +231,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Structure
 
     Public Class ObjectIdCollection
-        Implements IEnumerable
-
-        Private ReadOnly m_list As New List(Of ObjectId)
-
-        Public Sub New()
-        End Sub
-
-        Public Function Add(ByVal value As ObjectId) As Integer
-            m_list.Add(value)
-            Return m_list.Count - 1
-        End Function
+        Inherits Runtime.ListBase(Of ObjectId)
 
         Public Sub Clear()
             m_list.Clear()
@@ -250,55 +240,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Function Contains(ByVal value As ObjectId) As Boolean
             Return m_list.Contains(value)
         End Function
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
-        Default Public Property Item(ByVal index As Integer) As ObjectId
-            Get
-                Return m_list(index)
-            End Get
-            Set(ByVal value As ObjectId)
-                m_list(index) = value
-            End Set
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_list.GetEnumerator()
-        End Function
     End Class
 
     Public Class DBObjectCollection
-        Implements IEnumerable
-
-        Private ReadOnly m_list As New List(Of DBObject)
-
-        Public Sub New()
-        End Sub
-
-        Public Function Add(ByVal value As DBObject) As Integer
-            m_list.Add(value)
-            Return m_list.Count - 1
-        End Function
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As DBObject
-            Get
-                Return m_list(index)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_list.GetEnumerator()
-        End Function
+        Inherits Runtime.ListBase(Of DBObject)
     End Class
 #End Region
 

@@ -243,70 +243,12 @@ Namespace Autodesk.AutoCAD.Geometry
 
     ''' <summary>An ordered list of points.</summary>
     Public Class Point3dCollection
-        Implements IEnumerable
-
-        Private ReadOnly m_list As New List(Of Point3d)
-
-        Public Sub New()
-        End Sub
-
-        Public Function Add(ByVal value As Point3d) As Integer
-            m_list.Add(value)
-            Return m_list.Count - 1
-        End Function
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
-        Default Public Property Item(ByVal index As Integer) As Point3d
-            Get
-                Return m_list(index)
-            End Get
-            Set(ByVal value As Point3d)
-                m_list(index) = value
-            End Set
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_list.GetEnumerator()
-        End Function
+        Inherits Runtime.ListBase(Of Point3d)
     End Class
 
     ''' <summary>An ordered list of doubles.</summary>
     Public Class DoubleCollection
-        Implements IEnumerable
-
-        Private ReadOnly m_list As New List(Of Double)
-
-        Public Sub New()
-        End Sub
-
-        Public Function Add(ByVal value As Double) As Integer
-            m_list.Add(value)
-            Return m_list.Count - 1
-        End Function
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
-        Default Public Property Item(ByVal index As Integer) As Double
-            Get
-                Return m_list(index)
-            End Get
-            Set(ByVal value As Double)
-                m_list(index) = value
-            End Set
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return m_list.GetEnumerator()
-        End Function
+        Inherits Runtime.ListBase(Of Double)
     End Class
 
     ''' <summary>A 3D bounding block: empty when created; Set gives it two corners.</summary>

@@ -157,4 +157,38 @@ Namespace Autodesk.AutoCAD.Runtime
         End Sub
     End Class
 
+    ''' <summary>
+    ''' The stand-in's ordered lists (object ids, objects, points, doubles): Add gives the new
+    ''' item's index.
+    ''' </summary>
+    Public MustInherit Class ListBase(Of T)
+        Implements IEnumerable
+
+        Protected ReadOnly m_list As New List(Of T)
+
+        Public Function Add(ByVal value As T) As Integer
+            m_list.Add(value)
+            Return m_list.Count - 1
+        End Function
+
+        Public ReadOnly Property Count() As Integer
+            Get
+                Return m_list.Count
+            End Get
+        End Property
+
+        Default Public Property Item(ByVal index As Integer) As T
+            Get
+                Return m_list(index)
+            End Get
+            Set(ByVal value As T)
+                m_list(index) = value
+            End Set
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return m_list.GetEnumerator()
+        End Function
+    End Class
+
 End Namespace
