@@ -723,8 +723,8 @@ Public Class ShapeLoadOption
                     ' The names come in no set order under Mono; by number, "0" (the newest) is first.
                     Array.Sort(keys, Function(x, y) Val(x).CompareTo(Val(y)))
                     For Each szKey In keys
-                        ' Value names are taken in the order GetValueNames returns them. Empty or
-                        ' missing values are skipped rather than kept as blank entries.
+                        ' Value names are taken in that numeric order, not as GetValueNames returns
+                        ' them. Empty or missing values are skipped rather than kept as blank entries.
                         szValue = CStr(regChild.GetValue(szKey, Nothing))
                         If Not String.IsNullOrEmpty(szValue) Then
                             m_arMru.Add(szValue)

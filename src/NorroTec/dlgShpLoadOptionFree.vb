@@ -25,8 +25,8 @@ Partial Public Class DlgShpLoadOption
 		Try
 			m_bInitDialog = True
 			regform.RegLoad("form")
-			' A negative saved width or height skips the restore and keeps the designer size and
-			' position.
+			' A width or height of zero or less skips the restore and keeps the designer size and
+			' position: -1 when the entry is missing, 0 when no settings key exists yet.
 			If (0 < regform.width And 0 < regform.height) Then
 				Me.Height = regform.height
 				Me.Width = regform.width
