@@ -260,6 +260,25 @@ Public Class DialogTests
     End Sub
 
     ''' <summary>
+    ''' Options never saved, while the settings key is there (the host saved its toolbar): the
+    ''' attribute style stays the drawing's Standard style, with its height.
+    ''' </summary>
+    <Fact>
+    Public Sub UnsavedOptionsKeepTheStandardStyle()
+        Call New FormPosition().RegSave("toolbar")
+        Dim db As Database = HostApplicationServices.WorkingDatabase
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Dim styles As TextStyleTable = tr.GetObject(db.TextStyleTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+            CType(tr.GetObject(styles("Standard"), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), TextStyleTableRecord).TextSize = 2.5
+            tr.Commit()
+        End Using
+        ' What PDS2A loads before it opens the dialog.
+        Dim loaded As New ShapeLoadOption
+        Assert.True(loaded.LoadSettings())
+        Assert.Equal({"Standard", "2.5"}, {loaded.attdefStyleProperty.stylename, loaded.attdefStyleProperty.height.ToString()})
+    End Sub
+
+    ''' <summary>
     ''' The history lists the saved files newest first (here the newest can't be read, so the page
     ''' stays empty and the list full). A new file on a full history keeps the seven newest; choosing
     ''' an entry does what Browse does and moves it to the top.
@@ -441,7 +460,10 @@ Public Class DialogTests
     <Fact>
     Public Sub OkSavesEveryPageForTheNextPds2aAndCancelNothing()
         Dim file As String = Parcels("ok")
-        SaveHistory(file)
+        ' A file no longer there is left out of the list, and so out of the saved history.
+        Dim history As New ShapeLoadOption
+        history.mru.Add(file) : history.mru.Add(Path.Combine(m_dir, "moved.shp"))
+        history.SaveSettings()
         Dim messages = RunPds2a(
             Iterator Function(d As DlgShpLoadOption) As IEnumerable
                 Click(d.m_CBoxMValue)

@@ -233,18 +233,22 @@ Public Class Pds2aTests
         End Using
     End Sub
 
+    ''' <summary>Parts are open unless a part ends where it starts, within 0.0001.</summary>
     <Fact>
     Public Sub PolyLineZPartsAreOpen3DPolylines()
         RunPds2a(WithId("pipes", ShapeType.SHPT_POLYLINEZ, {New Double()()() {New Double()() {Pt(0, 0, 5), Pt(30, 40, 7)},
-                                                                           New Double()() {Pt(90, 90, 1), Pt(80, 80, 2), Pt(70, 95, 3)}}}),
+                                                                           New Double()() {Pt(90, 90, 1), Pt(80, 80, 2), Pt(70, 95, 3)},
+                                                                           New Double()() {Pt(0, 0, 1), Pt(9, 0, 1), Pt(9, 9, 1), Pt(0.00005, 0, 1)}}}),
                  AddressOf NoAttrib)
 
         Using t = Tr()
             Dim lines = Entities(t).Cast(Of Polyline3d).ToList()
-            Assert.Equal(2, lines.Count)
+            Assert.Equal(3, lines.Count)
             Assert.False(lines(0).Closed)
             Assert.Equal({New Point3d(0, 0, 5), New Point3d(30, 40, 7)}, lines(0).Vertices.Cast(Of Point3d))
             Assert.Equal(New Point3d(70, 95, 3), lines(1).Vertices(2))
+            Assert.True(lines(2).Closed)
+            Assert.Equal(3, lines(2).Vertices.Cast(Of Point3d).Count())
         End Using
     End Sub
 
@@ -329,6 +333,13 @@ Public Class Pds2aTests
             ' Top-left corner, one line (height + 0.2 height) apart, centred on the stack.
             Assert.Equal({"0 97.6", "0 92.8"}, texts.Select(Function(x) $"{x.Position.X} {Math.Round(x.Position.Y, 6)}"))
             Assert.All(texts, Sub(x) Assert.Equal({"Standard", "4"}, {x.TextStyleName, x.Height.ToString()}))
+        End Using
+
+        ' Side by side: widths 12 and 16.8 and a gap of one height, the row centred on the corner.
+        lo.textStack = TextPositionProperty.MultiTextStack.MTS_HORZ
+        shp.DrawPart(lo, 1.0)
+        Using t = Tr()
+            Assert.Equal({"-16.4 100", "-0.4 100"}, Entities(t).OfType(Of DBText).Skip(2).Select(Function(x) $"{Math.Round(x.Position.X, 6)} {x.Position.Y}"))
         End Using
     End Sub
 

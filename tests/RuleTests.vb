@@ -202,11 +202,18 @@ Public Class RuleTests
     End Sub
 
     ''' <summary>
-    ''' DlgShapeLayerExp and DlgShapeColorExp: bounds, their operators (＝ tests the low bound
-    ''' only) and the rule's layer or colour.
+    ''' DlgShapeLayerExp and DlgShapeColorExp: bounds, a zero one too, their operators (＝ tests
+    ''' the low bound only) and the rule's layer, with its lock and freeze, or colour.
     ''' </summary>
     <Fact>
     Public Sub EditingARangeRule()
+        Dim db As Database = HostApplicationServices.WorkingDatabase
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Dim low As New LayerTableRecord With {.Name = "LOW", .IsLocked = True, .IsFrozen = True}
+            CType(tr.GetObject(db.LayerTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), LayerTable).Add(low)
+            tr.AddNewlyCreatedDBObject(low, True)
+            tr.Commit()
+        End Using
         Dim opt = Options()
         Dim edit As Func(Of Integer, Integer, Integer, Integer, Action(Of Form)) =
             Function(low, op1, high, op2) Sub(f)
@@ -221,23 +228,26 @@ Public Class RuleTests
                                 ByField(f, "VAL", 2, 2)
                                 Pick(f, 0, "m_BtnEditMethod")
                                 Ok(f)
-                            End Sub, edit(1, 0, 12, 1))
+                            End Sub, edit(0, 0, 12, 1))
         Rules(opt, "Color", Sub(f)
                                 ByField(f, "VAL", 2, 2)
                                 Pick(f, 1, "m_BtnEditMethod")
                                 Ok(f)
-                            End Sub, edit(12, 2, 40, 0), Aci(9))
+                            End Sub, edit(12, 2, 0, 0), Aci(9))
 
         Dim layer As ShapeLayerExpression = opt.optionValue.shapeLayerExp(0)
         Dim color As ShapeColorExpression = opt.optionValue.shapeColorExp(1)
-        Assert.Equal({"1＜VAL≦12", "VAL＝12"}, {layer.GetExpString(), color.GetExpString()})
+        Assert.Equal({"0＜VAL≦12", "VAL＝12"}, {layer.GetExpString(), color.GetExpString()})
         Assert.Equal({"LOW", "9"}, {layer.layerproperty.layername, color.color.ColorIndex.ToString()})
-        Assert.Equal({False, True, True, False}, {layer.ExpValue("1"), layer.ExpValue("12"), color.ExpValue("12"), color.ExpValue("13")})
+        Assert.Equal({"0", "0"}, {layer.low, color.high})
+        Assert.Equal({True, True}, {layer.layerproperty.lock, layer.layerproperty.frozen})
+        Assert.Equal({False, True, True, True, False}, {layer.ExpValue("0"), layer.ExpValue("1"), layer.ExpValue("12"), color.ExpValue("12"), color.ExpValue("13")})
     End Sub
 
     ''' <summary>
-    ''' Add inserts an edited copy above the selected rule and Remove drops the selected one, the
-    ''' count following both; Up and Down move the selected rule. The list view rows follow.
+    ''' Add inserts an edited copy above the selected rule, and Remove, on with two rules or more,
+    ''' drops the selected one, the count following both; Up and Down move the selected rule. The
+    ''' list view rows follow.
     ''' </summary>
     <Theory>
     <InlineData("Layer")>
@@ -245,8 +255,12 @@ Public Class RuleTests
     Public Sub AddRemoveUpDown(ByVal which As String)
         Dim opt = Options()
         Dim before As New List(Of Object), count As Decimal, rows As Integer
+        Dim removable As Boolean
         Rules(opt, which,
               Sub(f)
+                  ByField(f, "VAL", 2, 1)
+                  Pick(f, 0, "m_BtnAddMethod")
+                  removable = Btn(f, "m_BtnRemoveMethod").Enabled
                   ByField(f, "VAL", 2, 3)
                   before.AddRange(CType(CallByName(f, "expressions", CallType.Get), ArrayList).Cast(Of Object))
                   Pick(f, 1, "m_BtnAddMethod")
@@ -257,8 +271,9 @@ Public Class RuleTests
                   rows = DialogDriver.Find(Of ListView)(f, "m_ListVwMethod").Items.Count
                   Ok(f)
               End Sub,
-              AddressOf Ok)
+              AddressOf Ok, AddressOf Ok)
 
+        Assert.True(removable)
         Dim after As ArrayList = If(which = "Layer", opt.optionValue.shapeLayerExp, opt.optionValue.shapeColorExp)
         ' Rows A B C: Add above B gives A + B C, Up on C gives A + C B, Down on A gives + A C B,
         ' and Remove takes A, still selected.

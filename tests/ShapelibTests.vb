@@ -124,6 +124,9 @@ Public Class ShapelibTests
             Assert.Equal({True, True, True}, {rule.ExpValue(atLow), rule.ExpValue(inside), rule.ExpValue(atHigh)})
             rule.exp1 = 2
             Assert.Equal({True, False, False}, {rule.ExpValue(atLow), rule.ExpValue(inside), rule.ExpValue(atHigh)})
+            ' "＝" reads no high bound, so an empty one doesn't matter.
+            rule.high = String.Empty
+            Assert.True(rule.ExpValue(atLow))
         Next
         ' Numbers compare by value, text as text: "9" is below "10" only as a number.
         Dim r As New ShapeLayerExpression(Field(type), "0", "9", "99", 1, 0)

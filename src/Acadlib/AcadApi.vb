@@ -411,7 +411,7 @@ Public Module AcadApi
             End Try
         End Using
 
-        If appregId <> Nothing Then
+        If Not regAppId.IsNull Then
             appregId = regAppId
         End If
 
@@ -760,6 +760,8 @@ Public Module AcadApi
                     color = lrec.Color
                     ltypeId = lrec.LinetypeObjectId
                     lweight = lrec.LineWeight
+                    bLock = lrec.IsLocked
+                    bFrozen = lrec.IsFrozen
                     GetLayerInfo = True
                 End If
 
@@ -1485,6 +1487,7 @@ Public Module AcadApi
                 ' belong to any database.
                 For Each rtObj In arDBObject
                     acBlkTblRec.AppendEntity(CType(rtObj, Entity))
+                    aTrans.AddNewlyCreatedDBObject(rtObj, True)
                 Next
 
                 aTrans.Commit()

@@ -157,6 +157,9 @@ Public Class LayerMinimumProperty
             ' Missing colour entries fall back to ByAci with index 7.
             iValue = CInt(regKey.GetValue(My.Resources.IDS_REG_ENTRY_LAYER_COLORMETHOD, ColorMethod.ByAci))
             Dim iColor As Integer = CInt(regKey.GetValue(My.Resources.IDS_REG_ENTRY_LAYER_COLOR, 7))
+            ' A true colour is stored as ByColor with its index only, and FromColorIndex takes no
+            ' ByColor, so it loads back as that ACI index.
+            If iValue = ColorMethod.ByColor Then iValue = ColorMethod.ByAci
             ' An index outside the Short range makes CShort throw OverflowException. The Catch
             ' below handles only AutoCAD exceptions, so this one reaches the caller.
             m_oColor = Color.FromColorIndex(iValue, CShort(iColor))
@@ -233,6 +236,7 @@ Public Class LayerMinimumProperty
                 szRegIdentifier = My.Resources.IDS_REG_ENTRY_LAYER_COLOR
             End If
             Dim iColor As Integer = CInt(My.Computer.Registry.GetValue(szKey, szRegIdentifier, 7))
+            If iValue = ColorMethod.ByColor Then iValue = ColorMethod.ByAci
             m_oColor = Color.FromColorIndex(iValue, CShort(iColor))
 
             If Not String.IsNullOrEmpty(szIdentifier) Then

@@ -8,7 +8,7 @@ Public Class MyTolerance
     Private Const EQUAL_VECTOR As Double = 0.0001
     Private Const EQUAL_POINT As Double = 0.0001
 
-    Private Shared m_oTolerance As Autodesk.AutoCAD.Geometry.Tolerance
+    Private Shared m_oTolerance As Autodesk.AutoCAD.Geometry.Tolerance = New Autodesk.AutoCAD.Geometry.Tolerance(EQUAL_VECTOR, EQUAL_POINT)
 
 #Region "Properties"
 

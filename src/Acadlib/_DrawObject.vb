@@ -195,16 +195,16 @@ Namespace Acadlib
                 Else
                     szEntry = My.Resources.IDS_REG_ENTRY_TEXT_STYLE_NAME
                 End If
-                ' A missing entry yields Nothing here, so the style name can become Nothing.
-                m_szTextStylename = CStr(My.Computer.Registry.GetValue(szKey, szEntry, Nothing))
+                ' A missing entry keeps the current style name.
+                m_szTextStylename = CStr(My.Computer.Registry.GetValue(szKey, szEntry, m_szTextStylename))
 
                 If Not String.IsNullOrEmpty(szIdentifier) Then
                     szEntry = szIdentifier + " " + My.Resources.IDS_REG_ENTRY_TEXT_STYLE_HEIGHT
                 Else
                     szEntry = My.Resources.IDS_REG_ENTRY_TEXT_STYLE_HEIGHT
                 End If
-                ' A missing height entry converts to 0, not to the style's height.
-                m_dTextHeight = CDbl(My.Computer.Registry.GetValue(szKey, szEntry, Nothing))
+                ' A missing height entry keeps the current height, the style's by default.
+                m_dTextHeight = CDbl(My.Computer.Registry.GetValue(szKey, szEntry, m_dTextHeight))
                 If Not String.IsNullOrEmpty(szIdentifier) Then
                     szEntry = szIdentifier + " " + My.Resources.IDS_REG_ENTRY_TEXT_STYLE_COLORMETHOD
                 Else
@@ -219,6 +219,8 @@ Namespace Acadlib
                     szEntry = My.Resources.IDS_REG_ENTRY_TEXT_STYLE_COLOR
                 End If
                 nColorIndex = CInt(My.Computer.Registry.GetValue(szKey, szEntry, 7))
+                ' A true colour is stored as ByColor with its index only; it loads as that ACI index.
+                If nColorMethod = ColorMethod.ByColor Then nColorMethod = ColorMethod.ByAci
                 ' An index above 32767 makes CShort throw an OverflowException. That exception is
                 ' not a runtime exception from AutoCAD, so the Catch below does not handle it.
                 m_oColor = Color.FromColorIndex(CType(nColorMethod, ColorMethod), CShort(nColorIndex))

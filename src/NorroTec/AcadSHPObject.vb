@@ -667,13 +667,28 @@ Namespace NorroTec
                     curGribName = String.Empty
                     If optionValue.textStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                         verticalSpace = optionValue.textStyleProperty.height
+                        ' As for the attributes, the row is the measured widths of the values plus
+                        ' one gap of one text height between each pair of names, and the start is
+                        ' set back from the row's width by the alignment.
+                        ReDim arWidth(optionValue.textAttribName.Count - 1)
+                        textOffset = verticalSpace * (optionValue.textAttribName.Count - 1)
+                        j = 0
+                        For Each tname As String In optionValue.textAttribName
+                            If Not String.IsNullOrEmpty(dict(tname)) Then
+                                Using measure As DBText = CreateTextObject(Point3d.Origin, dict(tname), GetTextStyleId(optionValue.textStyleProperty.stylename), optionValue.textStyleProperty, ent)
+                                    arWidth(j) = measure.GeometricExtents.MaxPoint.X - measure.GeometricExtents.MinPoint.X
+                                End Using
+                                textOffset = textOffset + arWidth(j)
+                            End If
+                            j = j + 1
+                        Next
                         Select Case optionValue.textStyleProperty.horizontalmode
                             Case TextHorizontalMode.TextLeft
                                 textOffset = 0.0
                             Case TextHorizontalMode.TextRight
-                                textOffset = 0.0
+                                textOffset = -textOffset
                             Case Else
-                                textOffset = 0.0
+                                textOffset = -textOffset / 2
                         End Select
                     Else
                         verticalSpace = optionValue.textStyleProperty.height * 0.2
@@ -693,17 +708,24 @@ Namespace NorroTec
                         pntIns = shapeMinPoint
                     End If
                     textStyleId = GetTextStyleId(optionValue.textStyleProperty.stylename)
+                    j = 0
                     For Each tname As String In optionValue.textAttribName
                         curGribName = dict(tname)
                         If Not String.IsNullOrEmpty(curGribName) Then
+                            ' A copy of the style is taken per label, so a horizontal row is left
+                            ' aligned from its start without changing the shared option.
+                            styleProp = New SYVAVIA.Acadlib.TextStyleMinimumProperty(optionValue.textStyleProperty)
                             If optionValue.textStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
+                                styleProp.horizontalmode = TextHorizontalMode.TextLeft
                                 pntNext = New Point3d(pntIns.X + textOffset, pntIns.Y, pntIns.Z)
+                                textOffset = textOffset + arWidth(j) + verticalSpace
                             Else
                                 textOffset = textOffset - optionValue.textStyleProperty.height - verticalSpace
                                 pntNext = New Point3d(pntIns.X, pntIns.Y + textOffset, pntIns.Z)
                             End If
-                            CreateText(pntNext, curGribName, textStyleId, optionValue.textStyleProperty, ent)
+                            CreateText(pntNext, curGribName, textStyleId, styleProp, ent)
                         End If
+                        j = j + 1
                     Next
                 End If
 

@@ -129,7 +129,7 @@ Public Class DlgShapeColor
 
             ' Build a custom numeric format whose pattern is as long as the field width. Width 10
             ' with 2 decimals gives 7 '#' and ".00", so "{0:#######.00}"; width 5 with no decimals
-            ' gives "{0:#####}".
+            ' gives "{0:#####0}", whose last "0" keeps a zero bound from formatting as empty.
             nWith = nWith - nDec - 1
             If 0 < nDec Then
                 nWith = nWith - 1
@@ -144,6 +144,8 @@ Public Class DlgShapeColor
                 For i = 0 To nDec
                     m_szFormatString = m_szFormatString + "0"
                 Next
+            Else
+                m_szFormatString = m_szFormatString + "0"
             End If
             m_szFormatString = m_szFormatString + "}"
             ' Only integer and double fields can be split into ranges. Any other type forces the
@@ -271,6 +273,7 @@ Public Class DlgShapeColor
                 'キーが存在しないとき
                 Exit Sub
             End If
+            HKeyMy.Close()
 
             formPos.RegLoad(section)
             ' Only a positive stored size and a non-negative stored position are applied.
@@ -803,6 +806,7 @@ Public Class DlgShapeColor
                 item.BackColor = dlg.expData.color.ColorValue
                 item.SubItems.Add(dlg.expString)
                 m_ListVwMethod.Items.Insert(nIndex, item)
+                EnableButtons()
                 ' The count follows the number of rows. The flag stops ValueChanged from
                 ' rebuilding the list, which would wipe the row just added.
                 m_bInitDialog = True

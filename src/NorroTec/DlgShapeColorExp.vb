@@ -93,7 +93,8 @@ Public Class DlgShapeColorExp
             m_szFormatString = "{0:"
             ' The loop runs intWidth + 1 times, so the count of "#" equals the integer digit
             ' count. For width 8 and dec 2: intWidth = 8 - 2 - 1 = 5, giving "{0:######.00}". For
-            ' width 5 and dec 0 it gives "{0:#####}".
+            ' width 5 and dec 0 it gives "{0:#####0}", whose last "0" keeps a zero from formatting
+            ' as an empty string.
             For i = 0 To intWidth
                 m_szFormatString = m_szFormatString & "#"
             Next
@@ -106,6 +107,8 @@ Public Class DlgShapeColorExp
                 For i = 0 To intDec
                     m_szFormatString = m_szFormatString & "0"
                 Next
+            Else
+                m_szFormatString = m_szFormatString & "0"
             End If
             m_szFormatString = m_szFormatString & "}"
 
@@ -126,16 +129,18 @@ Public Class DlgShapeColorExp
             ' the range throws.
             m_SpinLowValue.Minimum = Decimal.MinValue
             m_SpinLowValue.Maximum = Decimal.MaxValue
-            ' An exception here is caught and reported by the Catch below, and the dialog still
-            ' opens.
-            m_SpinLowValue.Value = Convert.ToDecimal(m_oExpData.low)
+            ' A bound that is empty or not numeric shows as 0, so the later controls are still set.
+            Dim decBound As Decimal
+            Decimal.TryParse(m_oExpData.low, decBound)
+            m_SpinLowValue.Value = decBound
 
             'spin-button設定(上限)
             m_SpinHighValue.DecimalPlaces = m_oExpData.fieldData.field.dec
             m_SpinHighValue.Increment = m_SpinLowValue.Increment
             m_SpinHighValue.Minimum = Decimal.MinValue
             m_SpinHighValue.Maximum = Decimal.MaxValue
-            m_SpinHighValue.Value = Convert.ToDecimal(m_oExpData.high)
+            Decimal.TryParse(m_oExpData.high, decBound)
+            m_SpinHighValue.Value = decBound
             ' exp1 and exp2 are indices into the operator lists: 0 is ＜, 1 is ≦, and 2 is ＝ (low
             ' side only). Setting Text on a DropDownList selects the item with the same text.
             m_CmbLowValue.Text = m_CmbLowValue.Items.Item(m_oExpData.exp1)

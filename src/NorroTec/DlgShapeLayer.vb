@@ -184,7 +184,7 @@ Namespace NorroTec
                 ' The digit count is chosen so the pattern is as wide as the field. Width 10 with
                 ' 2 decimals gives 6 here, so the loop below runs 0 To 6 for seven "#", then "."
                 ' and two "0": "{0:#######.00}" holds ten characters. Width 5 with no decimals
-                ' gives "{0:#####}".
+                ' gives "{0:#####0}", whose last "0" keeps a zero bound from formatting as empty.
                 nFieldLength = nFieldLength - nFieldDecimal - 1
                 If 0 < nFieldDecimal Then nFieldLength = nFieldLength - 1
 
@@ -201,6 +201,8 @@ Namespace NorroTec
                     For nIndex As Integer = 0 To nFieldDecimal
                         m_szFormatString = m_szFormatString + "0"
                     Next nIndex
+                Else
+                    m_szFormatString = m_szFormatString + "0"
                 End If
 
                 m_szFormatString = m_szFormatString + "}"
@@ -332,9 +334,11 @@ Namespace NorroTec
                 Dim szSubKey As String = "DlgShapeLayer"      ' 文字列は変えないこと
 
                 ' レジストリのチェック
-                If My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2) Is Nothing Then
+                Dim keyTest As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2)
+                If keyTest Is Nothing Then
                     Return
                 End If
+                keyTest.Close()
 
                 ' フォーム位置、サイズをレジストリから読む
                 formPos.RegLoad(szSubKey)
@@ -990,6 +994,7 @@ Namespace NorroTec
                         (dialog.expData.layerproperty.layername)
                     lvitem.SubItems.Add(dialog.expString)
                     m_ListVwMethod.Items.Insert(nIndex, lvitem)
+                    EnableButtons()
 
                     ' The count follows the number of rows. The flag keeps
                     ' SpinLayerNum_ValueChanged from clearing and regenerating the list, which

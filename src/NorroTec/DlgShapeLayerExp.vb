@@ -68,7 +68,7 @@ Public Class DlgShapeLayerExp
             Dim decset As Integer = m_oExpData.fieldData.field.dec
             ' With fieldlen = width - dec - 1, the loop below writes width - dec "#" characters.
             ' For example, width 8 and dec 2 give "{0:######.00}", and width 5 and dec 0 give
-            ' "{0:#####}".
+            ' "{0:#####0}".
             fieldlen = fieldlen - decset - 1
             If decset > 0 Then
                 Me.Width = Me.Width - 1
@@ -77,14 +77,16 @@ Public Class DlgShapeLayerExp
             For i As Integer = 0 To fieldlen
                 m_szFormatString += "#"
             Next
-            ' With no decimals, a zero value formats as an empty string, because "#" writes no
-            ' digit for an insignificant zero.
+            ' With no decimals, a last "0" keeps a zero value from formatting as an empty string,
+            ' because "#" writes no digit for an insignificant zero.
             If decset > 0 Then
                 decset = decset - 1
                 m_szFormatString += "."
                 For i As Integer = 0 To decset
                     m_szFormatString += "0"
                 Next
+            Else
+                m_szFormatString += "0"
             End If
             m_szFormatString += "}"
 
@@ -98,15 +100,17 @@ Public Class DlgShapeLayerExp
             ' throws.
             m_SpinLowValue.Minimum = -Decimal.MaxValue
             m_SpinLowValue.Maximum = Decimal.MaxValue
-            ' A low that is not numeric throws here. The catch only shows a message, so the later
-            ' controls keep their designer state.
-            m_SpinLowValue.Value = Convert.ToDecimal(m_oExpData.low)
+            ' A low that is empty or not numeric shows as 0, so the later controls are still set.
+            Dim decBound As Decimal
+            Decimal.TryParse(m_oExpData.low, decBound)
+            m_SpinLowValue.Value = decBound
 
             m_SpinHighValue.DecimalPlaces = m_oExpData.fieldData.field.dec
             m_SpinHighValue.Increment = m_SpinLowValue.Increment
             m_SpinHighValue.Minimum = -Decimal.MaxValue
             m_SpinHighValue.Maximum = Decimal.MaxValue
-            m_SpinHighValue.Value = Convert.ToDecimal(m_oExpData.high)
+            Decimal.TryParse(m_oExpData.high, decBound)
+            m_SpinHighValue.Value = decBound
             
             ' exp1 must be 0..2, or the Items lookup throws.
             m_CmbLowValue.Text = CStr(m_CmbLowValue.Items(m_oExpData.exp1))
@@ -200,6 +204,7 @@ Public Class DlgShapeLayerExp
                 m_oTextLayer = fmLayer.layerproperty
                 m_EditLayername.Text = m_oTextLayer.layername
             End If
+            fmLayer.Dispose()
 
 
         Catch ex As Exception

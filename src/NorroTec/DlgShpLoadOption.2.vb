@@ -163,8 +163,8 @@ Partial Public Class DlgShpLoadOption
             m_CBoxTextColor.Checked = False
             m_CmbTextPos.Items.Clear()
             m_RadioTextLayer1.Checked = True
-            m_RadioTextLayer2.Checked = True
-            m_RadioTextLayer3.Checked = True
+            m_RadioTextLayer2.Checked = False
+            m_RadioTextLayer3.Checked = False
             m_EditTextLayerName.Text = String.Empty
 
         Catch ex As Exception

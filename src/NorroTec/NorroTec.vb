@@ -56,7 +56,9 @@ Namespace NorroTec
                 m_toolbarPos.RegLoad("toolbar")
                 ' Dock status and floating rows are read only when IDS_REG_KEY2 exists under the
                 ' current user; otherwise the floating and zero defaults stay.
-                If My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2) IsNot Nothing Then
+                Dim keyTest As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2)
+                If keyTest IsNot Nothing Then
+                    keyTest.Close()
                     ' Dock status is stored as an Integer by Terminate and cast back to the enum
                     ' here.
                     m_toolbarDockStatus = CType(My.Computer.Registry.GetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_DOCKSTATUS, AcToolbarDockStatus.acToolbarFloating), AcToolbarDockStatus)
@@ -250,6 +252,7 @@ Namespace NorroTec
                     m_bLoaded = True
                 Else
                     szmsg = vbCrLf & My.Resources.IDS_PROMPT_CANCEL
+                    m_bLoaded = False
                 End If
                 ed.WriteMessage(szmsg)
                 'ズームエクステント
@@ -274,9 +277,8 @@ Namespace NorroTec
             Catch ex As System.Exception
                 Call WelviDorlib.ErrMsgBox("PDLISTDBFHEADERCommand", ex.Message, My.Resources.IDS_ERR_CAPTION_RUNTIME, MessageBoxIcon.Warning, MessageBoxButtons.OK)
             End Try
-            ' Requires a successful PDS2A on this instance; the name used is the last one chosen
-            ' in the dialog, even if that later load failed, because m_bLoaded is never set back
-            ' to False.
+            ' Requires that the last PDS2A on this instance loaded its file; a failed load sets
+            ' m_bLoaded back to False.
             If m_bLoaded = False Then
                 Acadlib.AcadApi.AcadPrompt(vbCrLf & My.Resources.IDS_ERR_SHP_NOT_LOADED)
                 Exit Sub

@@ -108,6 +108,8 @@ Namespace NorroTec
                 ' are missing from an existing key.
                 Dim type As Integer = CType(regKey.GetValue(My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORMETHOD, ColorMethod.ByAci), Integer)
                 Dim nACADIndex As Integer = CType(regKey.GetValue(My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORINDEX, 7), Integer)
+                ' A true colour is stored as ByColor with its index only; it loads as that ACI index.
+                If type = ColorMethod.ByColor Then type = ColorMethod.ByAci
                 m_oColor = Color.FromColorIndex(CType(type, ColorMethod), CShort(nACADIndex))
                 m_szLowValue = CType(regKey.GetValue(My.Resources.IDS_REG_ENTRY_EXP_LOW, Nothing), String)
                 m_nExp1 = CType(regKey.GetValue(My.Resources.IDS_REG_ENTRY_EXP1, 1), Integer)
@@ -123,15 +125,18 @@ Namespace NorroTec
                 ' Loading only goes ahead when IDS_REG_KEY2 exists under the current user. szKey
                 ' itself must be a full path that starts with a root name, as Registry.GetValue
                 ' requires.
-                If (My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2) Is Nothing) Then
+                Dim keyTest As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2)
+                If (keyTest Is Nothing) Then
                     Return
                 End If
+                keyTest.Close()
 
                 Dim szRegKey As String = szKey & "\\" & szIdentifier
                 ' If the subkey is absent, Registry.GetValue returns Nothing instead of the
-                ' default, and CType turns that into 0 for the method and the index.
-                Dim type As Integer = CType(My.Computer.Registry.GetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORMETHOD, ColorMethod.ByAci), Integer)
-                Dim nACADIndex As Integer = CType(My.Computer.Registry.GetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORINDEX, 7), Integer)
+                ' default, so the defaults are given again for the method and the index.
+                Dim type As Integer = CType(If(My.Computer.Registry.GetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORMETHOD, ColorMethod.ByAci), ColorMethod.ByAci), Integer)
+                Dim nACADIndex As Integer = CType(If(My.Computer.Registry.GetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORINDEX, 7), 7), Integer)
+                If type = ColorMethod.ByColor Then type = ColorMethod.ByAci
                 m_oColor = Color.FromColorIndex(CType(type, ColorMethod), CShort(nACADIndex))
                 m_szLowValue = CType(My.Computer.Registry.GetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_LOW, Nothing), String)
                 m_nExp1 = CType(My.Computer.Registry.GetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP1, 1), Integer)
@@ -148,9 +153,10 @@ Namespace NorroTec
             Try
                 regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORMETHOD, CType(m_oColor.ColorMethod, Integer))
                 regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORINDEX, m_oColor.ColorIndex)
-                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_LOW, m_szLowValue)
+                ' A bound loaded as Nothing is written as an empty string, which SetValue takes.
+                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_LOW, If(m_szLowValue, String.Empty))
                 regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP1, m_nExp1)
-                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_HIGH, m_szHighValue)
+                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_HIGH, If(m_szHighValue, String.Empty))
                 regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP2, m_nExp2)
             Catch e As Exception
                 ErrMsgBox("ShapeColorExpression.RegSave", e.Message, My.Resources.IDS_ERR_CAPTION_RUNTIME, MessageBoxIcon.Exclamation, MessageBoxButtons.OK)
@@ -163,14 +169,18 @@ Namespace NorroTec
 
                 My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORMETHOD, CType(m_oColor.ColorMethod, Integer))
                 My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_ACADCOLORINDEX, m_oColor.ColorIndex)
-                ' Empty bounds are not written, so any value already under the key stays and is
-                ' what RegLoad reads back.
+                ' An empty bound is written as an empty string, so a value saved earlier under the
+                ' key is cleared rather than read back by RegLoad.
                 If (Not String.IsNullOrEmpty(m_szLowValue)) Then
                     My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_LOW, m_szLowValue)
+                Else
+                    My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_LOW, String.Empty)
                 End If
                 My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP1, m_nExp1)
                 If (Not String.IsNullOrEmpty(m_szHighValue)) Then
                     My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_HIGH, m_szHighValue)
+                Else
+                    My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP_HIGH, String.Empty)
                 End If
                 My.Computer.Registry.SetValue(szRegKey, My.Resources.IDS_REG_ENTRY_EXP2, m_nExp2)
             Catch e As Exception
@@ -188,10 +198,10 @@ Namespace NorroTec
                 Dim nLow As Long = 0
                 If (Not Long.TryParse(m_szLowValue, nLow)) Then Exit Try
 
-                ' The high bound must parse even when exp1 asks only for equality. Otherwise the
-                ' result is false before any comparison runs.
+                ' The high bound must parse unless exp1 asks only for equality, which never reads
+                ' it. Otherwise the result is false before any comparison runs.
                 Dim nHigh As Long = 0
-                If (Not Long.TryParse(m_szHighValue, nHigh)) Then Exit Try
+                If (Not Long.TryParse(m_szHighValue, nHigh)) AndAlso (m_nExp1 = 0 OrElse m_nExp1 = 1) Then Exit Try
 
                 ' exp1 picks the low test: 0 means low < value, 1 means low <= value, and any
                 ' other value means value = low, where the high bound is never checked. Example:
@@ -251,7 +261,7 @@ Namespace NorroTec
                 If (Not Decimal.TryParse(m_szLowValue, dLow)) Then Exit Try
 
                 Dim dHigh As Decimal = 0
-                If (Not Decimal.TryParse(m_szHighValue, dHigh)) Then Exit Try
+                If (Not Decimal.TryParse(m_szHighValue, dHigh)) AndAlso (m_nExp1 = 0 OrElse m_nExp1 = 1) Then Exit Try
 
                 If (m_nExp1 = 0) Then
                     If (dLow < dValue1) Then

@@ -133,9 +133,11 @@ Namespace NorroTec
             Try
                 ' Without the base key nothing is loaded, and the current settings stay as they
                 ' were.
-                If My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2) Is Nothing Then
+                Dim keyTest As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2)
+                If keyTest Is Nothing Then
                     Return
                 End If
+                keyTest.Close()
                 Dim regKey As String = szKey + "\\" + szIdentifier
 
                 'Load in the user settings from the registry.
@@ -157,10 +159,11 @@ Namespace NorroTec
             Try
                 'Save the settings to the registry for the next session.
                 m_oLayer.RegSave(regKey)
-                ' Unlike the string-key overload, this writes the bounds unconditionally.
-                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_LOW, m_szLowValue)
+                ' Unlike the string-key overload, this writes the bounds unconditionally. A bound
+                ' loaded as Nothing is written as an empty string, which SetValue takes.
+                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_LOW, If(m_szLowValue, String.Empty))
                 regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP1, m_nExp1)
-                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_HIGH, m_szHighValue)
+                regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP_HIGH, If(m_szHighValue, String.Empty))
                 regKey.SetValue(My.Resources.IDS_REG_ENTRY_EXP2, m_nExp2)
             Catch ex As Exception
                 ErrMsgBox("ShapeLayerExpression.RegSave", ex.Message, My.Resources.IDS_ERR_CAPTION_RUNTIME, MessageBoxIcon.Exclamation, MessageBoxButtons.OK)
@@ -172,16 +175,20 @@ Namespace NorroTec
                 'Save the settings to the registry for the next session.
                 Dim regKey As String = szKey + "\\" + szIdentifier
                 m_oLayer.RegSave(regKey, Nothing)
-                ' Empty bounds are not written, so Nothing is never passed to the registry. A
-                ' bound saved earlier under this key stays there and is loaded back next session.
+                ' Nothing is never passed to the registry: an empty bound is written as an empty
+                ' string, so a bound saved earlier under this key is cleared, not loaded back.
                 If Not String.IsNullOrEmpty(m_szLowValue) Then
                     My.Computer.Registry.SetValue(regKey, My.Resources.IDS_REG_ENTRY_EXP_LOW, m_szLowValue)
+                Else
+                    My.Computer.Registry.SetValue(regKey, My.Resources.IDS_REG_ENTRY_EXP_LOW, String.Empty)
                 End If
 
                 My.Computer.Registry.SetValue(regKey, My.Resources.IDS_REG_ENTRY_EXP1, m_nExp1)
 
                 If Not String.IsNullOrEmpty(m_szHighValue) Then
                     My.Computer.Registry.SetValue(regKey, My.Resources.IDS_REG_ENTRY_EXP_HIGH, m_szHighValue)
+                Else
+                    My.Computer.Registry.SetValue(regKey, My.Resources.IDS_REG_ENTRY_EXP_HIGH, String.Empty)
                 End If
 
                 My.Computer.Registry.SetValue(regKey, My.Resources.IDS_REG_ENTRY_EXP2, m_nExp2)
@@ -193,9 +200,8 @@ Namespace NorroTec
 
 #Region "Layers Test Expression"
         ''' <summary>
-        ''' Every string must parse as Integer in the current culture or the test fails. This holds
-        ''' even for an exact match, so high must still parse, and a value such as "3.5" never
-        ''' matches.
+        ''' Every string must parse as Integer in the current culture or the test fails, except high
+        ''' for an exact match, which never reads it. A value such as "3.5" never matches.
         ''' </summary>
         Private Function ExpIntValue(ByVal szValue As String) As Boolean
             Dim result As Boolean = False
@@ -211,7 +217,7 @@ Namespace NorroTec
                     Return result
                 End If
 
-                If Integer.TryParse(m_szHighValue, nHigh) = False Then
+                If Integer.TryParse(m_szHighValue, nHigh) = False AndAlso (m_nExp1 = 0 OrElse m_nExp1 = 1) Then
                     Return result
                 End If
 
@@ -260,7 +266,7 @@ Namespace NorroTec
 
         ''' <summary>
         ''' Decimal gives exact comparisons of decimal text, so "0.1" equals "0.10". As in
-        ''' ExpIntValue, all three strings must parse or the result is False.
+        ''' ExpIntValue, the strings must parse or the result is False.
         ''' </summary>
         Private Function ExpDoubleValue(ByVal szValue As String) As Boolean
             Dim result As Boolean = False
@@ -276,7 +282,7 @@ Namespace NorroTec
                     Return result
                 End If
 
-                If Decimal.TryParse(m_szHighValue, dHigh) = False Then
+                If Decimal.TryParse(m_szHighValue, dHigh) = False AndAlso (m_nExp1 = 0 OrElse m_nExp1 = 1) Then
                     Return result
                 End If
 

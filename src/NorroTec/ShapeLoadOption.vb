@@ -50,8 +50,8 @@ Public Class ShapeLoadOption
 
     Private m_szSHPFilename As String
     ''' <summary>
-    ''' The newest path is first. AddMru never removes duplicates or trims the list, and
-    ''' SaveSettings writes only the first eight entries.
+    ''' The newest path is first. AddMru moves a path already listed to the front rather than
+    ''' adding it twice, never trims the list, and SaveSettings writes only the first eight entries.
     ''' </summary>
     Private m_arMru As StringCollection                     ' シェープファイル履歴
     Private m_bLoadMValueAsAttrib As Boolean                ' M値(3次元)を属性として与えるか？
@@ -662,8 +662,9 @@ Public Class ShapeLoadOption
     ' 備考：
     '==============================================================================
     Public Sub AddMru(ByVal path As String)
-        ' The path is inserted at the front without checking for an existing copy. For example,
-        ' adding A, then B, then A gives A, B, A, and only the first eight survive SaveSettings.
+        ' An existing copy of the path is removed before it is inserted at the front. For example,
+        ' adding A, then B, then A gives A, B, and only the first eight survive SaveSettings.
+        m_arMru.Remove(path)
         m_arMru.Insert(0, path)
     End Sub
 
@@ -755,6 +756,8 @@ Public Class ShapeLoadOption
                 ' A missing index defaults to 7 here, not to the 256 set by Init. CShort throws
                 ' for a stored index above 32767, which ends the load at this point.
                 i = CInt(reg.GetValue(My.Resources.IDS_REG_ENTRY_SHAPE_ACADCOLORINDEX, 7))
+                ' A true colour is stored as ByColor with its index only; it loads as that ACI index.
+                If nValue = ColorMethod.ByColor Then nValue = ColorMethod.ByAci
                 m_oShapeColor = Color.FromColorIndex(CType(nValue, ColorMethod), CShort(i))
                 ' シェープの色：0=シェープデータ、1=メニュー指定、2=式に従う
                 m_nShapeColorMode = CInt(reg.GetValue(My.Resources.IDS_REG_ENTRY_SHAPE_COLOR_MODE, m_nShapeColorMode))
@@ -871,6 +874,8 @@ Public Class ShapeLoadOption
                 ' M値の小数点以下桁数
                 reg.SetValue(My.Resources.IDS_REG_ENTRY_MVALUE_DEC, m_nMValueDec)
                 ' シェープファイルの履歴
+                ' The old entries are dropped first, so a shorter history leaves none behind.
+                reg.DeleteSubKey(My.Resources.IDS_REG_ENTRY_MRU, False)
                 nSize = m_arMru.Count
                 If 0 < nSize Then
                     ' History is capped at eight entries. For example, twelve entries write
@@ -911,7 +916,8 @@ Public Class ShapeLoadOption
                 ' シェープの色
                 reg.SetValue(My.Resources.IDS_REG_ENTRY_SHAPE_ACADCOLORMETHOD, CInt(m_oShapeColor.ColorMethod))
                 ' Only the index is written here; the colour method is saved beside it.
-                ' LoadSettings rebuilds the colour from both through FromColorIndex.
+                ' LoadSettings rebuilds the colour from both through FromColorIndex, with ByAci in
+                ' place of ByColor.
                 reg.SetValue(My.Resources.IDS_REG_ENTRY_SHAPE_ACADCOLORINDEX, m_oShapeColor.ColorIndex)
                 ' シェープの色：0=シェープデータ、1=メニュー指定、2=式に従う
                 reg.SetValue(My.Resources.IDS_REG_ENTRY_SHAPE_COLOR_MODE, m_nShapeColorMode)

@@ -631,7 +631,7 @@ Partial Public Class DlgShpLoadOption
 	Handles m_EditHatchScale.Validating
 		Dim value As Double
 		Try
-			If Me.ActiveControl Is m_EditTextHeight Or _
+			If Me.ActiveControl Is m_EditHatchScale Or _
 			Me.ActiveControl Is Cancel_Button Or Me.ActiveControl Is m_BtnHelp Then
 				Exit Sub
 			End If

@@ -104,6 +104,7 @@ Module CommonModule
         ReadSHPandDBFFile = False
         Dim hSHP As IntPtr = IntPtr.Zero
         Dim hDBF As IntPtr = IntPtr.Zero
+        Dim pMeter As ProgressMeter = Nothing
         Try
             ' Upper bound 3 gives four elements, the X, Y, Z and M bounds that SHPGetInfo fills.
             Dim adMinBound(3), adMaxBound(3) As Double
@@ -111,7 +112,6 @@ Module CommonModule
             Dim nShapeType As ShapeType
             Dim pAcadSHPObject As AcadSHPObject
             Dim colAcadSHPObjt As New Collection
-            Dim pMeter As ProgressMeter = Nothing
             Dim colBlockname As StringCollection = Nothing
             hSHP = IntPtr.Zero
 
@@ -283,6 +283,11 @@ Module CommonModule
             ' early Exit Function returns.
             If hSHP <> IntPtr.Zero Then SHPClose(hSHP)
             If hDBF <> IntPtr.Zero Then DBFClose(hDBF)
+            ' A meter still running after an error is stopped here.
+            If pMeter IsNot Nothing Then
+                pMeter.Stop()
+                pMeter.Dispose()
+            End If
         End Try
     End Function
 
@@ -597,7 +602,7 @@ Module CommonModule
                         ByVal ext As String, _
                         ByVal caption As String, _
                         ByVal filter As String) As String
-        Dim pDialog = New OpenFileDialog
+        Using pDialog As New OpenFileDialog
         Try
             ' With no previous file, the dialog opens in My Documents. Otherwise it opens on the
             ' previous file's folder and name.
@@ -619,6 +624,7 @@ Module CommonModule
         Else
             Return pDialog.FileName
         End If
+        End Using
     End Function
 End Module
 End Namespace

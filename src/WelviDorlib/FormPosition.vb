@@ -66,9 +66,11 @@ Namespace WelviDorlib
         Public Sub RegLoad(ByVal szIdentifier As String)
             Try
                 'registry availible?
-                If Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2) Is Nothing Then
+                Dim keyTest As RegistryKey = Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2)
+                If keyTest Is Nothing Then
                     Exit Sub
                 End If
+                keyTest.Close()
 
                 Dim szEntry As String
                 szEntry = szIdentifier + My.Resources.IDS_REG_ENTRY_WIDTH
