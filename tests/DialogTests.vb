@@ -460,10 +460,7 @@ Public Class DialogTests
     <Fact>
     Public Sub OkSavesEveryPageForTheNextPds2aAndCancelNothing()
         Dim file As String = Parcels("ok")
-        ' A file no longer there is left out of the list, and so out of the saved history.
-        Dim history As New ShapeLoadOption
-        history.mru.Add(file) : history.mru.Add(Path.Combine(m_dir, "moved.shp"))
-        history.SaveSettings()
+        SaveHistory(file)
         Dim messages = RunPds2a(
             Iterator Function(d As DlgShpLoadOption) As IEnumerable
                 Click(d.m_CBoxMValue)

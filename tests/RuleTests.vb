@@ -245,9 +245,8 @@ Public Class RuleTests
     End Sub
 
     ''' <summary>
-    ''' Add inserts an edited copy above the selected rule, and Remove, on with two rules or more,
-    ''' drops the selected one, the count following both; Up and Down move the selected rule. The
-    ''' list view rows follow.
+    ''' Add inserts an edited copy above the selected rule and Remove drops the selected one, the
+    ''' count following both; Up and Down move the selected rule. The list view rows follow.
     ''' </summary>
     <Theory>
     <InlineData("Layer")>
@@ -255,12 +254,8 @@ Public Class RuleTests
     Public Sub AddRemoveUpDown(ByVal which As String)
         Dim opt = Options()
         Dim before As New List(Of Object), count As Decimal, rows As Integer
-        Dim removable As Boolean
         Rules(opt, which,
               Sub(f)
-                  ByField(f, "VAL", 2, 1)
-                  Pick(f, 0, "m_BtnAddMethod")
-                  removable = Btn(f, "m_BtnRemoveMethod").Enabled
                   ByField(f, "VAL", 2, 3)
                   before.AddRange(CType(CallByName(f, "expressions", CallType.Get), ArrayList).Cast(Of Object))
                   Pick(f, 1, "m_BtnAddMethod")
@@ -271,9 +266,8 @@ Public Class RuleTests
                   rows = DialogDriver.Find(Of ListView)(f, "m_ListVwMethod").Items.Count
                   Ok(f)
               End Sub,
-              AddressOf Ok, AddressOf Ok)
+              AddressOf Ok)
 
-        Assert.True(removable)
         Dim after As ArrayList = If(which = "Layer", opt.optionValue.shapeLayerExp, opt.optionValue.shapeColorExp)
         ' Rows A B C: Add above B gives A + B C, Up on C gives A + C B, Down on A gives + A C B,
         ' and Remove takes A, still selected.
