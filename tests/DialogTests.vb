@@ -216,6 +216,28 @@ Public Class DialogTests
         Assert.Empty(messages)
     End Sub
 
+    ''' <summary>A line file whose smallest line is level takes the hatch scale and heights from its width.</summary>
+    <Fact>
+    Public Sub BrowseTakesHeightsFromALevelLine()
+        Dim file As String = Path.Combine(m_dir, "kerbs.shp")
+        WriteShp(file, ShapeType.SHPT_POLYLINE, {New Double()()() {New Double()() {Pt(0, 0), Pt(20, 0)}}, New Double()()() {New Double()() {Pt(0, 10), Pt(40, 50)}}})
+        WriteDbf(Path.ChangeExtension(file, "dbf"), {New Object() {"ID", FieldType.FTInteger, 4, 0}}, {New Object() {1}, New Object() {2}})
+        Dim shown As String() = Nothing
+        Dim messages = RunPds2a(
+            Iterator Function(d As DlgShpLoadOption) As IEnumerable
+                Post(d.m_BtnPath)
+                Yield Nothing
+                shown = {d.m_EditHatchScale.Text, d.m_EditAttdefHeight.Text}
+                ' Closing checks the boxes, so they get text it takes whatever they showed.
+                d.m_EditHatchScale.Text = "1"
+                d.m_EditAttdefHeight.Text = "1"
+                d.Cancel_Button.PerformClick()
+            End Function,
+            Function(f) OpenFile(f, file))
+        Assert.Empty(messages)
+        Assert.Equal({"4", "4"}, shown)
+    End Sub
+
     ''' <summary>
     ''' Files Browse can't take are told of and leave the pages as they were; without a .dbf, No
     ''' rejects the file and Yes takes its shapes only.

@@ -212,6 +212,17 @@ Public Class Pds2aTests
         End Using
     End Sub
 
+    ''' <summary>Each outer ring of a polygon, an island, is hatched on its own.</summary>
+    <Fact>
+    Public Sub EveryOuterRingHasItsHatch()
+        RunPds2a(WithId("islands", ShapeType.SHPT_POLYGON, {New Double()()() {Square(0, 0, 10), Square(50, 0, 10)}}), AddressOf NoAttrib)
+
+        Using t = Tr()
+            Dim ents = Entities(t)
+            Assert.Equal(ents.OfType(Of Polyline2d).Select(Function(p) p.ObjectId), ents.OfType(Of Hatch).Select(Function(h) h.LoopObjectIds(0)(0)))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PolygonZIs3DPolylineHatchedWithChosenPatternAndFixedScale()
         Dim file As String = WithId("zones", ShapeType.SHPT_POLYGONZ,

@@ -436,9 +436,14 @@ Namespace NorroTec
                     'Shapeオブジェクト描画
                     resultId = arPart.Draw(m_eType, ent)
                     If arPart.type = Shapelib.PartType.SHPP_OUTERRING Then
-                        ' Only the first id returned for a ring is used as a hatch boundary. If
-                        ' there are several outer rings, the last one drawn wins, while every
-                        ' inner ring is kept.
+                        ' Only the first id returned for a ring is used as a hatch boundary. Each
+                        ' outer ring gets its own hatch, with the inner rings that follow it; the
+                        ' last one is hatched after the loop.
+                        If Not outerHatchId.IsNull Then
+                            Dim ringHatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, dMin, 0.0)
+                            If Not ringHatchId.IsNull Then hostIds.Add(ringHatchId)
+                            innerHatchIds = New ObjectIdCollection
+                        End If
                         outerHatchId = resultId(0)
                     ElseIf arPart.type = Shapelib.PartType.SHPP_INNERRING Then
                         innerHatchIds.Add(resultId(0))

@@ -234,6 +234,10 @@ Partial Public Class DlgShpLoadOption
 						' zeros.
 						minimumWidth = m_shapeMinimumExtents.MaxPoint.X - m_shapeMinimumExtents.MinPoint.X
 						minimumHeight = m_shapeMinimumExtents.MaxPoint.Y - m_shapeMinimumExtents.MinPoint.Y
+						' A zero side, as of a level or upright line, is left out, as the auto hatch
+						' scale leaves it out, so neither the scale nor a height becomes 0.
+						If minimumWidth <= 0 Then minimumWidth = minimumHeight
+						If minimumHeight <= 0 Then minimumHeight = minimumWidth
 						minimumSize = Math.Min(minimumWidth, minimumHeight) / 5.0#
 						m_EditHatchScale.Text = String.Format("{0:0.######}", minimumSize)
 						minimumGap = minimumHeight / 5.0#
@@ -308,6 +312,10 @@ Partial Public Class DlgShpLoadOption
 					If (CommonModule.GetMinimumExtents(m_CmbPath.Text, m_shapeMinimumExtents)) Then
 						minimumWidth = m_shapeMinimumExtents.MaxPoint.X - m_shapeMinimumExtents.MinPoint.X
 						minimumHeight = m_shapeMinimumExtents.MaxPoint.Y - m_shapeMinimumExtents.MinPoint.Y
+						' A zero side, as of a level or upright line, is left out, as the auto hatch
+						' scale leaves it out, so neither the scale nor a height becomes 0.
+						If minimumWidth <= 0 Then minimumWidth = minimumHeight
+						If minimumHeight <= 0 Then minimumHeight = minimumWidth
 						minimumSize = Math.Min(minimumWidth, minimumHeight) / 5.0#
 						m_EditHatchScale.Text = String.Format("{0:0.######}", minimumSize)
 						minimumGap = minimumHeight / 5.0#
