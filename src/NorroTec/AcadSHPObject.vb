@@ -670,6 +670,7 @@ Namespace NorroTec
                         optionValue.textStyleProperty.color = ent.color
                     End If
                     curGribName = String.Empty
+                    textStyleId = GetTextStyleId(optionValue.textStyleProperty.stylename)
                     If optionValue.textStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                         verticalSpace = optionValue.textStyleProperty.height
                         ' As for the attributes, the row is the measured widths of the values plus
@@ -680,7 +681,7 @@ Namespace NorroTec
                         j = 0
                         For Each tname As String In optionValue.textAttribName
                             If Not String.IsNullOrEmpty(dict(tname)) Then
-                                Using measure As DBText = CreateTextObject(Point3d.Origin, dict(tname), GetTextStyleId(optionValue.textStyleProperty.stylename), optionValue.textStyleProperty, ent)
+                                Using measure As DBText = CreateTextObject(Point3d.Origin, dict(tname), textStyleId, optionValue.textStyleProperty, ent)
                                     arWidth(j) = measure.GeometricExtents.MaxPoint.X - measure.GeometricExtents.MinPoint.X
                                 End Using
                                 textOffset = textOffset + arWidth(j)
@@ -712,7 +713,6 @@ Namespace NorroTec
                     Else
                         pntIns = shapeMinPoint
                     End If
-                    textStyleId = GetTextStyleId(optionValue.textStyleProperty.stylename)
                     j = 0
                     For Each tname As String In optionValue.textAttribName
                         curGribName = dict(tname)
