@@ -9,7 +9,7 @@ Namespace WelviDorlib
         ''' height, left and top change these fields in place instead.
         ''' </summary>
         Private m_oSize As System.Drawing.Size
-        Private m_oPosiotion As System.Drawing.Point
+        Private m_oPosition As System.Drawing.Point
 
         Public Property size() As System.Drawing.Size
             Get
@@ -37,26 +37,26 @@ Namespace WelviDorlib
         End Property
         Public Property position() As System.Drawing.Point
             Get
-                Return (m_oPosiotion)
+                Return (m_oPosition)
             End Get
             Set(ByVal value As System.Drawing.Point)
-                m_oPosiotion = value
+                m_oPosition = value
             End Set
         End Property
         Public Property left() As Integer
             Get
-                Return (m_oPosiotion.X)
+                Return (m_oPosition.X)
             End Get
             Set(ByVal value As Integer)
-                m_oPosiotion.X = value
+                m_oPosition.X = value
             End Set
         End Property
         Public Property top() As Integer
             Get
-                Return (m_oPosiotion.Y)
+                Return (m_oPosition.Y)
             End Get
             Set(ByVal value As Integer)
-                m_oPosiotion.Y = value
+                m_oPosition.Y = value
             End Set
         End Property
         ''' <summary>
