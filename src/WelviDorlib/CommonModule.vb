@@ -523,7 +523,7 @@ Module CommonModule
                        Not pDBFData.field.type = FieldType.FTLogical And _
                        Not pDBFData.field.type = FieldType.FTString Then
                         '
-                        ' filed type is FTInvalid
+                        ' field type is FTInvalid
                         '
                         fvalue = vbCrLf & String.Format("Warning DBF:{0}({1}) is Unknown FieldType({2}).", _
                                                         pDBFData.field.name, _

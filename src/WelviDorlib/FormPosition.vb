@@ -65,7 +65,7 @@ Namespace WelviDorlib
         ''' </summary>
         Public Sub RegLoad(ByVal szIdentifier As String)
             Try
-                'registry availible?
+                'registry available?
                 Dim keyTest As RegistryKey = Registry.CurrentUser.OpenSubKey(My.Resources.IDS_REG_KEY2)
                 If keyTest Is Nothing Then
                     Exit Sub
