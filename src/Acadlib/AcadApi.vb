@@ -1809,7 +1809,7 @@ Public Module AcadApi
         Return retId
     End Function
 
-    Function IsClockWize(ByVal arPoint As Point3dCollection) As Boolean
+    Function IsClockwise(ByVal arPoint As Point3dCollection) As Boolean
 
         Dim i, j As Integer
         Dim tp1, tp2 As Point2d

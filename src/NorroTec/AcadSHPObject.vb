@@ -99,7 +99,7 @@ Namespace NorroTec
                 Next
                 ' ポリゴンは右回りが外周、左回りが穴
                 If isPolygon Then
-                    If IsClockWize(part.coords) Then
+                    If IsClockwise(part.coords) Then
                         part.type = Shapelib.PartType.SHPP_OUTERRING
                     Else
                         part.type = Shapelib.PartType.SHPP_INNERRING
