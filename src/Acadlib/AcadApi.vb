@@ -1283,7 +1283,7 @@ Public Module AcadApi
                 If ErrorStatus.AmbiguousOutput = ex.ErrorStatus Then
                     ' eAmbiguousOutput 5 (0x5, 0xFFFFFFFB)
                     szMsg = vbCrLf & String.Format(My.Resources.IDS_ERR_HATCH_AMBIGUOUS_OUTPUT, scale)
-                ElseIf 420 = ex.ErrorStatus Then
+                ElseIf ErrorStatus.HatchTooDense = ex.ErrorStatus Then
                     ' eHatchTooDense 420 (0x1A4, 0xFFFFFE5C)
                     szMsg = vbCrLf & String.Format(My.Resources.IDS_ERR_HATCH_TOO_DENSE, scale)
                 Else
