@@ -1232,13 +1232,10 @@ Public Module AcadApi
                                Optional ByVal pattern_name As String = "solid", _
                                Optional ByVal scale As Double = 1.0, _
                                Optional ByVal angle As Double = 0.0) As DBObject
-        Static cntEnd As Integer = 0
-
         Dim hatchObj As Hatch = Nothing
         Dim szMsg As String = String.Empty
         Try
             Dim objIdColl As New ObjectIdCollection()
-            cntEnd = cntEnd + 1
             objIdColl.Add(external_objId)
 
             hatchObj = New Hatch()
