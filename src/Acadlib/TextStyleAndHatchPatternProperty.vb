@@ -129,7 +129,7 @@ Namespace Acadlib
             Dim xFontWidthScale, xFontObliquingAngle As Double
             ' If the style lookup reports failure, the height falls back to 1.0 rather than
             ' keeping an earlier value.
-            If Not AcadApi.GetTextStyleInfo(xFontId, m_dTextHeight, xFontWidthScale, xFontObliquingAngle, m_szTextStylename) Then
+            If Not AcadApi.GetTextStyleInfo(xFontId, m_dTextHeight, xFontObliquingAngle, xFontWidthScale, m_szTextStylename) Then
                 m_dTextHeight = 1.0
             End If
         End Sub
