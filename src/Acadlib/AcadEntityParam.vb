@@ -16,7 +16,7 @@ Public Class AcadEntityParam
     Private m_oColor As Color
     Private m_szLTName As String
     Private m_dLTScale As Double
-    Private m_eLTWeight As LineWeight
+    Private m_eLWeight As LineWeight
 
 #Region "Properties"
 
@@ -25,7 +25,7 @@ Public Class AcadEntityParam
         m_oColor = Color.FromColorIndex(ColorMethod.ByAci, 256)
         m_szLTName = ""
         m_dLTScale = 1.0
-        m_eLTWeight = LineWeight.ByLayer
+        m_eLWeight = LineWeight.ByLayer
     End Sub
 
     Public Property layerProperty() As LayerMinimumProperty
@@ -64,12 +64,12 @@ Public Class AcadEntityParam
         End Set
     End Property
 
-    Public Property ltweight() As LineWeight
+    Public Property lweight() As LineWeight
         Get
-            ltweight = m_eLTWeight
+            lweight = m_eLWeight
         End Get
         Set(ByVal Value As LineWeight)
-            m_eLTWeight = Value
+            m_eLWeight = Value
         End Set
     End Property
 #End Region
@@ -104,7 +104,7 @@ Public Class AcadEntityParam
         ent.LinetypeScale = m_dLTScale
 
         ' set lineweight
-        ent.LineWeight = m_eLTWeight
+        ent.LineWeight = m_eLWeight
     End Sub
 
 End Class
