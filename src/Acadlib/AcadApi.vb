@@ -241,7 +241,7 @@ Public Module AcadApi
         acEdit.WriteMessage(msg)
     End Sub
 
-    Function UnLockLayer(ByVal layerId As ObjectId, Optional ByVal bLock As Boolean = Nothing) As Boolean
+    Function UnLockLayer(ByVal layerId As ObjectId, Optional ByVal bLock As Boolean = False) As Boolean
         Dim bOld As Boolean
         bOld = Nothing
 
@@ -1506,7 +1506,7 @@ Public Module AcadApi
     End Function
 
     Function CreateBlock(ByRef szBlockName As String, ByVal arObjectId As ObjectIdCollection, _
-                         Optional ByVal bErase As Boolean = Nothing) As ObjectId
+                         Optional ByVal bErase As Boolean = False) As ObjectId
         Dim acCurDb As Database
         Dim blkId As ObjectId = ObjectId.Null
         Dim acBlkTblRec As BlockTableRecord = Nothing
