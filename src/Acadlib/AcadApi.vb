@@ -241,7 +241,7 @@ Public Module AcadApi
         acEdit.WriteMessage(msg)
     End Sub
 
-    Function UnLockLayer(ByVal layerId As ObjectId, Optional ByVal bLock As Boolean = Nothing) As Boolean
+    Function UnLockLayer(ByVal layerId As ObjectId, Optional ByVal bLock As Boolean = False) As Boolean
         Dim bOld As Boolean
         bOld = Nothing
 
@@ -1232,13 +1232,10 @@ Public Module AcadApi
                                Optional ByVal pattern_name As String = "solid", _
                                Optional ByVal scale As Double = 1.0, _
                                Optional ByVal angle As Double = 0.0) As DBObject
-        Static cntEnd As Integer = 0
-
         Dim hatchObj As Hatch = Nothing
         Dim szMsg As String = String.Empty
         Try
             Dim objIdColl As New ObjectIdCollection()
-            cntEnd = cntEnd + 1
             objIdColl.Add(external_objId)
 
             hatchObj = New Hatch()
@@ -1283,7 +1280,7 @@ Public Module AcadApi
                 If ErrorStatus.AmbiguousOutput = ex.ErrorStatus Then
                     ' eAmbiguousOutput 5 (0x5, 0xFFFFFFFB)
                     szMsg = vbCrLf & String.Format(My.Resources.IDS_ERR_HATCH_AMBIGUOUS_OUTPUT, scale)
-                ElseIf 420 = ex.ErrorStatus Then
+                ElseIf ErrorStatus.HatchTooDense = ex.ErrorStatus Then
                     ' eHatchTooDense 420 (0x1A4, 0xFFFFFE5C)
                     szMsg = vbCrLf & String.Format(My.Resources.IDS_ERR_HATCH_TOO_DENSE, scale)
                 Else
@@ -1509,7 +1506,7 @@ Public Module AcadApi
     End Function
 
     Function CreateBlock(ByRef szBlockName As String, ByVal arObjectId As ObjectIdCollection, _
-                         Optional ByVal bErase As Boolean = Nothing) As ObjectId
+                         Optional ByVal bErase As Boolean = False) As ObjectId
         Dim acCurDb As Database
         Dim blkId As ObjectId = ObjectId.Null
         Dim acBlkTblRec As BlockTableRecord = Nothing
@@ -1809,7 +1806,7 @@ Public Module AcadApi
         Return retId
     End Function
 
-    Function IsClockWize(ByVal arPoint As Point3dCollection) As Boolean
+    Function IsClockwise(ByVal arPoint As Point3dCollection) As Boolean
 
         Dim i, j As Integer
         Dim tp1, tp2 As Point2d
