@@ -372,7 +372,7 @@ Namespace NorroTec
             Dim textOffset As Double
             Dim formatString As String
             Dim decsize, j As Integer
-            Dim curAttName, curGribName As String
+            Dim curAttName, curAttValue As String
             Dim styleProp As SYVAVIA.Acadlib.TextStyleMinimumProperty
             Dim newAttId, textStyleId As ObjectId
             Dim dir As Vector3d
@@ -405,7 +405,7 @@ Namespace NorroTec
                         '条件用フィールド名設定
                         curAttName = optionValue.currentFieldName
                         'データからフィールド値を取得
-                        curGribName = dict(curAttName)
+                        curAttValue = dict(curAttName)
                         'レイヤーはフィールド値で指定している、かつカスタムの場合
                         If optionValue.shapeLayerMode = SYVAVIA.Acadlib.LAYERSETTING_STATUS.LROP_CUSTOM Then
                             arShapeLayerExp = optionValue.shapeLayerExp
@@ -413,7 +413,7 @@ Namespace NorroTec
                                 ' The field value is the same for every part, so every part gets
                                 ' the same result. When no expression matches, ent keeps whatever
                                 ' layer it already had.
-                                If layerExp.ExpValue(curGribName) Then
+                                If layerExp.ExpValue(curAttValue) Then
                                     ent.layerProperty = layerExp.layerproperty
                                     Exit For
                                 End If
@@ -425,7 +425,7 @@ Namespace NorroTec
                             For Each color In arShapeColorExp
                                 ' As with the layer, a colour with no matching expression leaves
                                 ' ent's current colour in place.
-                                If color.ExpValue(curGribName) Then
+                                If color.ExpValue(curAttValue) Then
                                     ent.color = color.color
                                     Exit For
                                 End If
@@ -483,7 +483,7 @@ Namespace NorroTec
                                 '描画色を文字ｈ色にコピー
                                 optionValue.attdefStyleProperty.color = ent.color
                             End If
-                            curGribName = String.Empty
+                            curAttValue = String.Empty
                             '文字列描画幅取得
                             If optionValue.attdefStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                                 verticalSpace = optionValue.attdefStyleProperty.height
@@ -492,8 +492,8 @@ Namespace NorroTec
 
                                 textOffset = 0
                                 For Each tname As String In optionValue.attribNames
-                                    curGribName = dict(tname)
-                                    If Not String.IsNullOrEmpty(curGribName) Then
+                                    curAttValue = dict(tname)
+                                    If Not String.IsNullOrEmpty(curAttValue) Then
                                         If optionValue.attdefStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                                             ' Width is measured on a throwaway attribute at the
                                             ' origin, aligned left and bottom, so the maximum X of
@@ -505,7 +505,7 @@ Namespace NorroTec
                                             attrib.Height = optionValue.attdefStyleProperty.height
                                             attrib.HorizontalMode = TextHorizontalMode.TextLeft
                                             attrib.VerticalMode = TextVerticalMode.TextBottom
-                                            attrib.TextString = curGribName
+                                            attrib.TextString = curAttValue
                                             arWidth(j) = attrib.GeometricExtents.MaxPoint.X
                                             textOffset = textOffset + attrib.GeometricExtents.MaxPoint.X
                                             attrib.Dispose()
@@ -553,8 +553,8 @@ Namespace NorroTec
                             textStyleId = GetTextStyleId(optionValue.attdefStyleProperty.stylename)
                             j = 0
                             For Each tname As String In optionValue.attribNames
-                                curGribName = dict(tname)
-                                If Not String.IsNullOrEmpty(curGribName) Then
+                                curAttValue = dict(tname)
+                                If Not String.IsNullOrEmpty(curAttValue) Then
                                     ' A copy of the style is taken per label, so forcing left
                                     ' alignment for a horizontal row does not change the shared
                                     ' option. The chosen alignment is already folded into the
@@ -576,7 +576,7 @@ Namespace NorroTec
                                         textOffset = textOffset - styleProp.height - verticalSpace
                                         pntNext = New Point3d(pntIns.X, pntIns.Y + textOffset, pntIns.Z)
                                     End If
-                                    newAttId = CreateAttdef(pntNext, curGribName, tname, textStyleId, styleProp, ent)
+                                    newAttId = CreateAttdef(pntNext, curAttValue, tname, textStyleId, styleProp, ent)
                                     If Not newAttId.IsNull Then
                                         hostIds.Add(newAttId)
                                     End If
@@ -623,8 +623,8 @@ Namespace NorroTec
                                             ' Tags restart at M値1 for every part, so a multi-part
                                             ' shape holds repeated tag names.
                                             curAttName = String.Format("M値{0}", j + 1)
-                                            curGribName = String.Format(formatString, shapeVal)
-                                            newAttId = CreateAttdef(pntIns, curGribName, curAttName, textStyleId, optionValue.attdefStyleProperty, ent)
+                                            curAttValue = String.Format(formatString, shapeVal)
+                                            newAttId = CreateAttdef(pntIns, curAttValue, curAttName, textStyleId, optionValue.attdefStyleProperty, ent)
                                             If Not newAttId.IsNull Then
                                                 hostIds.Add(newAttId)
                                             End If
@@ -669,7 +669,7 @@ Namespace NorroTec
                         '描画色を文字ｈ色にコピー
                         optionValue.textStyleProperty.color = ent.color
                     End If
-                    curGribName = String.Empty
+                    curAttValue = String.Empty
                     textStyleId = GetTextStyleId(optionValue.textStyleProperty.stylename)
                     If optionValue.textStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                         verticalSpace = optionValue.textStyleProperty.height
@@ -715,8 +715,8 @@ Namespace NorroTec
                     End If
                     j = 0
                     For Each tname As String In optionValue.textAttribName
-                        curGribName = dict(tname)
-                        If Not String.IsNullOrEmpty(curGribName) Then
+                        curAttValue = dict(tname)
+                        If Not String.IsNullOrEmpty(curAttValue) Then
                             ' A copy of the style is taken per label, so a horizontal row is left
                             ' aligned from its start without changing the shared option.
                             styleProp = New SYVAVIA.Acadlib.TextStyleMinimumProperty(optionValue.textStyleProperty)
@@ -728,7 +728,7 @@ Namespace NorroTec
                                 textOffset = textOffset - optionValue.textStyleProperty.height - verticalSpace
                                 pntNext = New Point3d(pntIns.X, pntIns.Y + textOffset, pntIns.Z)
                             End If
-                            CreateText(pntNext, curGribName, textStyleId, styleProp, ent)
+                            CreateText(pntNext, curAttValue, textStyleId, styleProp, ent)
                         End If
                         j = j + 1
                     Next
