@@ -362,8 +362,6 @@ Namespace NorroTec
             Dim arWidth() As Double
             Dim attrib As AttributeReference
             Dim isUseFieldValue As Boolean
-            Dim expDict As Dictionary(Of String, SYVAVIA.Acadlib.LayerMinimumProperty)
-            expDict = Nothing
             Dim ent As New SYVAVIA.Acadlib.AcadEntityParam
             Dim shapeVal As Double
             Dim pntNext, pntMax, pntMin, pntIns As Point3d
