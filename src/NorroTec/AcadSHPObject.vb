@@ -753,9 +753,7 @@ Namespace NorroTec
         Public Function GetResbuf(ByVal optionValue As ShapeLoadOption) As ResultBuffer
             Dim arMemberName As System.Collections.Specialized.StringCollection = optionValue.attribNames
             Dim resbuf As ResultBuffer = Nothing
-            Dim arDbfFieldValue As Collection
-            arDbfFieldValue = m_arDBFFieldVal
-            If arDbfFieldValue Is Nothing Then Return Nothing
+            If m_arDBFFieldVal Is Nothing Then Return Nothing
             If arMemberName Is Nothing OrElse arMemberName.Count <= 0 Then Return Nothing
 
             Try
