@@ -758,12 +758,12 @@ Namespace NorroTec
 
             Try
                 Dim ar As AcadSHPSinglePart
-                Dim vDbfVal, tmpValue, vAppVal, vCurGrpCodVal, vStartVal, vVal As TypedValue
+                Dim vDbfVal, tmpValue, vAppVal, vCurGrpCodVal, vStartVal, vEndVal As TypedValue
                 Dim RbValues(1) As TypedValue
                 Dim v As Double
                 vAppVal = New TypedValue(DxfCode.ExtendedDataRegAppName, My.Resources.IDS_APPNAME_ACAD)
                 vStartVal = New TypedValue(DxfCode.ExtendedDataControlString, "{")
-                vVal = New TypedValue(DxfCode.ExtendedDataControlString, "}")
+                vEndVal = New TypedValue(DxfCode.ExtendedDataControlString, "}")
                 RbValues(0) = vAppVal
                 RbValues(1) = vStartVal
                 resbuf = New ResultBuffer(RbValues)
@@ -792,10 +792,10 @@ Namespace NorroTec
                                 resbuf.Add(tmpValue)
                                 resbuf.Add(vDbfVal)
                             Next
-                            resbuf.Add(vVal)
+                            resbuf.Add(vEndVal)
                         End If
                     Next
-                    resbuf.Add(vVal)
+                    resbuf.Add(vEndVal)
                 End If
 
                 '１つのShapeオブジェクトに登録できるXDATA
@@ -816,7 +816,7 @@ Namespace NorroTec
                         resbuf.Add(vDbfVal)
                     End If
                 Next
-                resbuf.Add(vVal)
+                resbuf.Add(vEndVal)
 
             Catch ex As System.Exception
                 If Not resbuf Is Nothing Then
