@@ -399,7 +399,7 @@ Public Class DlgShapeColor
         End Try
     End Sub
     '----------------------------------------------
-    Private Sub DlgShapeLayer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DlgShapeColor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
             ' Radio buttons and the spin box are set below. Without this flag, their handlers
@@ -544,7 +544,7 @@ Public Class DlgShapeColor
         Me.Close()
     End Sub
     '----------------------------------------------
-    Private Sub RadioLayer1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor1.CheckedChanged
+    Private Sub RadioColor1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor1.CheckedChanged
         Try
             If m_bInitDialog Then
                 Exit Sub
@@ -570,7 +570,7 @@ Public Class DlgShapeColor
         End Try
     End Sub
     '----------------------------------------------
-    Private Sub RadioLayer2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor2.CheckedChanged
+    Private Sub RadioColor2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor2.CheckedChanged
         Try
             If m_bInitDialog Then
                 Exit Sub
