@@ -10,7 +10,7 @@ Public Class DlgShapeLayerExp
     Dim m_decHighMin As Decimal
     Dim m_decHighMax As Decimal
     Dim m_szExpString As String
-    Dim m_oTextLayer As LayerMinimumProperty
+    Dim m_oLayer As LayerMinimumProperty
     Dim m_szFormatString As String
 
     Public Sub New()
@@ -90,7 +90,7 @@ Public Class DlgShapeLayerExp
             End If
             m_szFormatString += "}"
 
-            m_oTextLayer = m_oExpData.layerproperty
+            m_oLayer = m_oExpData.layerproperty
             m_EditLayername.Text = m_oExpData.layerproperty.layername
 
             m_SpinLowValue.DecimalPlaces = m_oExpData.fieldData.field.dec
@@ -137,14 +137,14 @@ Public Class DlgShapeLayerExp
 
         ' Layer names are compared case-insensitively. Properties are reloaded only when the typed
         ' name differs.
-        sValue1 = m_oTextLayer.layername.ToLower
+        sValue1 = m_oLayer.layername.ToLower
         sValue2 = m_EditLayername.Text.ToLower
 
         If sValue1 <> sValue2 Then
-            m_oTextLayer.LoadPropertyFromLayername(m_EditLayername.Text)
+            m_oLayer.LoadPropertyFromLayername(m_EditLayername.Text)
         End If
 
-        m_oExpData.layerproperty = m_oTextLayer
+        m_oExpData.layerproperty = m_oLayer
 
         ' The bounds are stored as strings formatted by the field's format, not as the raw Decimal
         ' values.
@@ -190,19 +190,19 @@ Public Class DlgShapeLayerExp
             Dim sValue1 As String, sValue2 As String
             Dim fmLayer As DlgLayer
 
-            sValue1 = m_oTextLayer.layername.ToLower
+            sValue1 = m_oLayer.layername.ToLower
             sValue2 = m_EditLayername.Text.ToLower
 
             If String.Compare(sValue1, sValue2) <> 0 Then
-                m_oTextLayer.LoadPropertyFromLayername(m_EditLayername.Text)
+                m_oLayer.LoadPropertyFromLayername(m_EditLayername.Text)
             End If
 
             ' The typed name is synced first, so the picker opens on the layer the user typed.
-            fmLayer = New DlgLayer(m_oTextLayer)
+            fmLayer = New DlgLayer(m_oLayer)
             If fmLayer.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' The layer is replaced only when the picker returns OK.
-                m_oTextLayer = fmLayer.layerproperty
-                m_EditLayername.Text = m_oTextLayer.layername
+                m_oLayer = fmLayer.layerproperty
+                m_EditLayername.Text = m_oLayer.layername
             End If
             fmLayer.Dispose()
 
