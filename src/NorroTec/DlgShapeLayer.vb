@@ -255,14 +255,14 @@ Namespace NorroTec
                         ' Splits the sorted value range into equal steps. Values 0 to 100 with 5
                         ' layers give a step of 20 and bounds 20, 40, 60 and 80, so the ranges are
                         ' 0-20, 20-40, 40-60, 60-80 and 80-100.
-                        Dim paso As Double = (max - min) / CType(m_SpinLayerNum.Value, Double)
+                        Dim stepValue As Double = (max - min) / m_SpinLayerNum.Value
 
                         max = min
 
                         ' Runs count - 1 times for the inner bounds. The last range is added after
                         ' the loop, so a count of 1 yields one range from minimum to maximum.
-                        For nIndex As Integer = 0 To CType(m_SpinLayerNum.Value - 2, Integer)
-                            max += paso
+                        For nIndex As Integer = 0 To m_SpinLayerNum.Value - 2
+                            max += stepValue
                             eelem = String.Format(m_szFormatString, max)
                             ' Formatting to the field's precision can make neighbouring bounds
                             ' equal, and such an empty range is skipped. For example, an integer
