@@ -870,7 +870,6 @@ Namespace NorroTec
                 ' 311 split in two gives 156.
                 Dim nSize As Integer = m_ListVwMethod.Width - 4
                 Dim nWidth As Integer = CInt(nSize / m_ListVwMethod.Columns.Count)
-                Dim nColCount As Integer = m_ListVwMethod.Columns.Count - 1
                 For Each columnHeader As System.Windows.Forms.ColumnHeader In m_ListVwMethod.Columns
                     columnHeader.Width = nWidth
                 Next columnHeader
