@@ -15,7 +15,7 @@ Imports norroTec.SYVAVIA.Acadlib.ERROR_STATUS
 
 Namespace NorroTec
 
-    Partial Public Class AcadSHPObject
+    Public Class AcadSHPObject
         Private m_eType As Shapelib.ShapeType '形状タイプ
         Private m_nShapeId As Integer '形状ID
         Private m_arPart As New Collection '各パートデータ(AcadSHPSinglePart)
