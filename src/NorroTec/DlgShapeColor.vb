@@ -124,18 +124,18 @@ Public Class DlgShapeColor
             Dim oFld As Shapelib.DBFFieldData = m_arFieldData(nCurrentIndex)
             m_szCurrentField = oFld.field.name
 
-            Dim nWith As Integer = oFld.field.width, nDec As Integer = oFld.field.dec
+            Dim nWidth As Integer = oFld.field.width, nDec As Integer = oFld.field.dec
             Dim i As Integer
 
             ' Build a custom numeric format whose pattern is as long as the field width. Width 10
             ' with 2 decimals gives 7 '#' and ".00", so "{0:#######.00}"; width 5 with no decimals
             ' gives "{0:#####0}", whose last "0" keeps a zero bound from formatting as empty.
-            nWith = nWith - nDec - 1
+            nWidth = nWidth - nDec - 1
             If 0 < nDec Then
-                nWith = nWith - 1
+                nWidth = nWidth - 1
             End If
             m_szFormatString = "{0:"
-            For i = 0 To nWith
+            For i = 0 To nWidth
                 m_szFormatString = m_szFormatString + "#"
             Next
             If 0 < nDec Then
