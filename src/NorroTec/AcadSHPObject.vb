@@ -344,12 +344,12 @@ Namespace NorroTec
         '------------------------------------
         '機能:パート描画
         '引数:optionValue=描画オプション
-        '   :文字配置基準となる原点
+        '   :hatchScale=ハッチングの尺度
         '戻値:作成されたAutoCADエンティティのObjectID
         '備考:なし
         '------------------------------------
         Public Function DrawPart(ByVal optionValue As ShapeLoadOption, _
-                                    ByVal dMin As Double, _
+                                    ByVal hatchScale As Double, _
                                     Optional ByVal xrecname As String = "", _
                                     Optional ByVal szBlockname As String = "") As Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
             Dim resultId As New ObjectIdCollection
@@ -438,7 +438,7 @@ Namespace NorroTec
                         ' outer ring gets its own hatch, with the inner rings that follow it; the
                         ' last one is hatched after the loop.
                         If Not outerHatchId.IsNull Then
-                            Dim ringHatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, dMin, 0.0)
+                            Dim ringHatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, hatchScale, 0.0)
                             If Not ringHatchId.IsNull Then hostIds.Add(ringHatchId)
                             innerHatchIds = New ObjectIdCollection
                         End If
@@ -458,7 +458,7 @@ Namespace NorroTec
                 If Not outerHatchId.IsNull Then
                     'レイヤーはフィールド値で指定している場合は使用できない
                     'フィールド値に基づき動的変更にのこと
-                    Dim hatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, dMin, 0.0)
+                    Dim hatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, hatchScale, 0.0)
                     If Not hatchId.IsNull Then
                         hostIds.Add(hatchId)
                     End If
