@@ -88,7 +88,7 @@ Public Class ShapelibTests
         Dim part As AcadSHPSinglePart = shp.parts(1)
         Assert.Equal(New Point3d(4, 5, 0), part.coords(0))
         Assert.Equal(12.5, part.mValues(0))
-        Assert.Equal(12.5, shp.m_max)
+        Assert.Equal(12.5, shp.mValueMax)
     End Sub
 
     <Fact>

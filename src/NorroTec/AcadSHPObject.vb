@@ -214,7 +214,7 @@ Namespace NorroTec
         '戻値:なし
         '備考:なし
         '------------------------------------
-        Public Property m_min() As Double
+        Public Property mValueMin() As Double
             Set(ByVal value As Double)
                 m_dMValueMin = value
             End Set
@@ -229,7 +229,7 @@ Namespace NorroTec
         '戻値:なし
         '備考:なし
         '------------------------------------
-        Public Property m_max() As Double
+        Public Property mValueMax() As Double
             Set(ByVal value As Double)
                 m_dMValueMax = value
             End Set
