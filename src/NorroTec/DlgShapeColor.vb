@@ -187,7 +187,7 @@ Public Class DlgShapeColor
                     ' adds 80-100.
                     Dim nCount As Integer = m_listValue.Count - 1
                     Dim st, ed, tmpEd As String
-                    Dim dwStartValue, dwEdValue, dwIncreaseValue As Double
+                    Dim dStartValue, dEndValue, dStepValue As Double
 
                     ' If m_listValue is empty, this index throws and the handler below shows the
                     ' error.
@@ -196,17 +196,17 @@ Public Class DlgShapeColor
                     tmpEd = ed
                     ' The assignments from String to Double are implicit conversions, so they
                     ' follow the current culture's number format.
-                    dwStartValue = st
-                    dwEdValue = ed
+                    dStartValue = st
+                    dEndValue = ed
                     ' The spin box minimum is 1, so this never divides by zero. With a count of 1
                     ' the loop below does not run and a single range from start to end is added.
-                    dwIncreaseValue = (dwEdValue - dwStartValue) / m_SpinColorNum.Value
-                    dwEdValue = dwStartValue
+                    dStepValue = (dEndValue - dStartValue) / m_SpinColorNum.Value
+                    dEndValue = dStartValue
                     Dim nIndex As Integer = 1
                     Dim exp As ShapeColorExpression
                     For i = 0 To m_SpinColorNum.Value - 2
-                        dwEdValue = dwEdValue + dwIncreaseValue
-                        ed = String.Format(m_szFormatString, dwEdValue)
+                        dEndValue = dEndValue + dStepValue
+                        ed = String.Format(m_szFormatString, dEndValue)
                         ' A range is skipped when both bounds format to the same text, for example
                         ' when the step is finer than the field's decimals allow. In that case the
                         ' list holds fewer rows than the spin count.
