@@ -15,7 +15,7 @@ Imports norroTec.SYVAVIA.Acadlib.ERROR_STATUS
 
 Namespace NorroTec
 
-    Partial Public Class AcadSHPObject
+    Public Class AcadSHPObject
         Private m_eType As Shapelib.ShapeType '形状タイプ
         Private m_nShapeId As Integer '形状ID
         Private m_arPart As New Collection '各パートデータ(AcadSHPSinglePart)
@@ -214,7 +214,7 @@ Namespace NorroTec
         '戻値:なし
         '備考:なし
         '------------------------------------
-        Public Property m_min() As Double
+        Public Property mValueMin() As Double
             Set(ByVal value As Double)
                 m_dMValueMin = value
             End Set
@@ -229,7 +229,7 @@ Namespace NorroTec
         '戻値:なし
         '備考:なし
         '------------------------------------
-        Public Property m_max() As Double
+        Public Property mValueMax() As Double
             Set(ByVal value As Double)
                 m_dMValueMax = value
             End Set
@@ -344,12 +344,12 @@ Namespace NorroTec
         '------------------------------------
         '機能:パート描画
         '引数:optionValue=描画オプション
-        '   :文字配置基準となる原点
+        '   :hatchScale=ハッチングの尺度
         '戻値:作成されたAutoCADエンティティのObjectID
         '備考:なし
         '------------------------------------
         Public Function DrawPart(ByVal optionValue As ShapeLoadOption, _
-                                    ByVal dMin As Double, _
+                                    ByVal hatchScale As Double, _
                                     Optional ByVal xrecname As String = "", _
                                     Optional ByVal szBlockname As String = "") As Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
             Dim resultId As New ObjectIdCollection
@@ -362,8 +362,6 @@ Namespace NorroTec
             Dim arWidth() As Double
             Dim attrib As AttributeReference
             Dim isUseFieldValue As Boolean
-            Dim expDict As Dictionary(Of String, SYVAVIA.Acadlib.LayerMinimumProperty)
-            expDict = Nothing
             Dim ent As New SYVAVIA.Acadlib.AcadEntityParam
             Dim shapeVal As Double
             Dim pntNext, pntMax, pntMin, pntIns As Point3d
@@ -372,7 +370,7 @@ Namespace NorroTec
             Dim textOffset As Double
             Dim formatString As String
             Dim decsize, j As Integer
-            Dim curAttName, curGribName As String
+            Dim curAttName, curAttValue As String
             Dim styleProp As SYVAVIA.Acadlib.TextStyleMinimumProperty
             Dim newAttId, textStyleId As ObjectId
             Dim dir As Vector3d
@@ -405,7 +403,7 @@ Namespace NorroTec
                         '条件用フィールド名設定
                         curAttName = optionValue.currentFieldName
                         'データからフィールド値を取得
-                        curGribName = dict(curAttName)
+                        curAttValue = dict(curAttName)
                         'レイヤーはフィールド値で指定している、かつカスタムの場合
                         If optionValue.shapeLayerMode = SYVAVIA.Acadlib.LAYERSETTING_STATUS.LROP_CUSTOM Then
                             arShapeLayerExp = optionValue.shapeLayerExp
@@ -413,7 +411,7 @@ Namespace NorroTec
                                 ' The field value is the same for every part, so every part gets
                                 ' the same result. When no expression matches, ent keeps whatever
                                 ' layer it already had.
-                                If layerExp.ExpValue(curGribName) Then
+                                If layerExp.ExpValue(curAttValue) Then
                                     ent.layerProperty = layerExp.layerproperty
                                     Exit For
                                 End If
@@ -425,7 +423,7 @@ Namespace NorroTec
                             For Each color In arShapeColorExp
                                 ' As with the layer, a colour with no matching expression leaves
                                 ' ent's current colour in place.
-                                If color.ExpValue(curGribName) Then
+                                If color.ExpValue(curAttValue) Then
                                     ent.color = color.color
                                     Exit For
                                 End If
@@ -440,7 +438,7 @@ Namespace NorroTec
                         ' outer ring gets its own hatch, with the inner rings that follow it; the
                         ' last one is hatched after the loop.
                         If Not outerHatchId.IsNull Then
-                            Dim ringHatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, dMin, 0.0)
+                            Dim ringHatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, hatchScale, 0.0)
                             If Not ringHatchId.IsNull Then hostIds.Add(ringHatchId)
                             innerHatchIds = New ObjectIdCollection
                         End If
@@ -460,7 +458,7 @@ Namespace NorroTec
                 If Not outerHatchId.IsNull Then
                     'レイヤーはフィールド値で指定している場合は使用できない
                     'フィールド値に基づき動的変更にのこと
-                    Dim hatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, dMin, 0.0)
+                    Dim hatchId As ObjectId = CreateHatch(outerHatchId, innerHatchIds, ent, optionValue.hatchPattern, hatchScale, 0.0)
                     If Not hatchId.IsNull Then
                         hostIds.Add(hatchId)
                     End If
@@ -483,7 +481,7 @@ Namespace NorroTec
                                 '描画色を文字ｈ色にコピー
                                 optionValue.attdefStyleProperty.color = ent.color
                             End If
-                            curGribName = String.Empty
+                            curAttValue = String.Empty
                             '文字列描画幅取得
                             If optionValue.attdefStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                                 verticalSpace = optionValue.attdefStyleProperty.height
@@ -492,8 +490,8 @@ Namespace NorroTec
 
                                 textOffset = 0
                                 For Each tname As String In optionValue.attribNames
-                                    curGribName = dict(tname)
-                                    If Not String.IsNullOrEmpty(curGribName) Then
+                                    curAttValue = dict(tname)
+                                    If Not String.IsNullOrEmpty(curAttValue) Then
                                         If optionValue.attdefStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                                             ' Width is measured on a throwaway attribute at the
                                             ' origin, aligned left and bottom, so the maximum X of
@@ -505,7 +503,7 @@ Namespace NorroTec
                                             attrib.Height = optionValue.attdefStyleProperty.height
                                             attrib.HorizontalMode = TextHorizontalMode.TextLeft
                                             attrib.VerticalMode = TextVerticalMode.TextBottom
-                                            attrib.TextString = curGribName
+                                            attrib.TextString = curAttValue
                                             arWidth(j) = attrib.GeometricExtents.MaxPoint.X
                                             textOffset = textOffset + attrib.GeometricExtents.MaxPoint.X
                                             attrib.Dispose()
@@ -553,8 +551,8 @@ Namespace NorroTec
                             textStyleId = GetTextStyleId(optionValue.attdefStyleProperty.stylename)
                             j = 0
                             For Each tname As String In optionValue.attribNames
-                                curGribName = dict(tname)
-                                If Not String.IsNullOrEmpty(curGribName) Then
+                                curAttValue = dict(tname)
+                                If Not String.IsNullOrEmpty(curAttValue) Then
                                     ' A copy of the style is taken per label, so forcing left
                                     ' alignment for a horizontal row does not change the shared
                                     ' option. The chosen alignment is already folded into the
@@ -576,7 +574,7 @@ Namespace NorroTec
                                         textOffset = textOffset - styleProp.height - verticalSpace
                                         pntNext = New Point3d(pntIns.X, pntIns.Y + textOffset, pntIns.Z)
                                     End If
-                                    newAttId = CreateAttdef(pntNext, curGribName, tname, textStyleId, styleProp, ent)
+                                    newAttId = CreateAttdef(pntNext, curAttValue, tname, textStyleId, styleProp, ent)
                                     If Not newAttId.IsNull Then
                                         hostIds.Add(newAttId)
                                     End If
@@ -623,8 +621,8 @@ Namespace NorroTec
                                             ' Tags restart at M値1 for every part, so a multi-part
                                             ' shape holds repeated tag names.
                                             curAttName = String.Format("M値{0}", j + 1)
-                                            curGribName = String.Format(formatString, shapeVal)
-                                            newAttId = CreateAttdef(pntIns, curGribName, curAttName, textStyleId, optionValue.attdefStyleProperty, ent)
+                                            curAttValue = String.Format(formatString, shapeVal)
+                                            newAttId = CreateAttdef(pntIns, curAttValue, curAttName, textStyleId, optionValue.attdefStyleProperty, ent)
                                             If Not newAttId.IsNull Then
                                                 hostIds.Add(newAttId)
                                             End If
@@ -669,7 +667,7 @@ Namespace NorroTec
                         '描画色を文字ｈ色にコピー
                         optionValue.textStyleProperty.color = ent.color
                     End If
-                    curGribName = String.Empty
+                    curAttValue = String.Empty
                     textStyleId = GetTextStyleId(optionValue.textStyleProperty.stylename)
                     If optionValue.textStack = TextPositionProperty.MultiTextStack.MTS_HORZ Then
                         verticalSpace = optionValue.textStyleProperty.height
@@ -715,8 +713,8 @@ Namespace NorroTec
                     End If
                     j = 0
                     For Each tname As String In optionValue.textAttribName
-                        curGribName = dict(tname)
-                        If Not String.IsNullOrEmpty(curGribName) Then
+                        curAttValue = dict(tname)
+                        If Not String.IsNullOrEmpty(curAttValue) Then
                             ' A copy of the style is taken per label, so a horizontal row is left
                             ' aligned from its start without changing the shared option.
                             styleProp = New SYVAVIA.Acadlib.TextStyleMinimumProperty(optionValue.textStyleProperty)
@@ -728,7 +726,7 @@ Namespace NorroTec
                                 textOffset = textOffset - optionValue.textStyleProperty.height - verticalSpace
                                 pntNext = New Point3d(pntIns.X, pntIns.Y + textOffset, pntIns.Z)
                             End If
-                            CreateText(pntNext, curGribName, textStyleId, styleProp, ent)
+                            CreateText(pntNext, curAttValue, textStyleId, styleProp, ent)
                         End If
                         j = j + 1
                     Next
@@ -755,19 +753,17 @@ Namespace NorroTec
         Public Function GetResbuf(ByVal optionValue As ShapeLoadOption) As ResultBuffer
             Dim arMemberName As System.Collections.Specialized.StringCollection = optionValue.attribNames
             Dim resbuf As ResultBuffer = Nothing
-            Dim arDbfFieldValue As Collection
-            arDbfFieldValue = m_arDBFFieldVal
-            If arDbfFieldValue Is Nothing Then Return Nothing
+            If m_arDBFFieldVal Is Nothing Then Return Nothing
             If arMemberName Is Nothing OrElse arMemberName.Count <= 0 Then Return Nothing
 
             Try
                 Dim ar As AcadSHPSinglePart
-                Dim vDbfVal, tmpValue, vAppVal, vCurGrpCodVal, vStartVal, vVal As TypedValue
+                Dim vDbfVal, tmpValue, vAppVal, vCurGrpCodVal, vStartVal, vEndVal As TypedValue
                 Dim RbValues(1) As TypedValue
                 Dim v As Double
                 vAppVal = New TypedValue(DxfCode.ExtendedDataRegAppName, My.Resources.IDS_APPNAME_ACAD)
                 vStartVal = New TypedValue(DxfCode.ExtendedDataControlString, "{")
-                vVal = New TypedValue(DxfCode.ExtendedDataControlString, "}")
+                vEndVal = New TypedValue(DxfCode.ExtendedDataControlString, "}")
                 RbValues(0) = vAppVal
                 RbValues(1) = vStartVal
                 resbuf = New ResultBuffer(RbValues)
@@ -796,10 +792,10 @@ Namespace NorroTec
                                 resbuf.Add(tmpValue)
                                 resbuf.Add(vDbfVal)
                             Next
-                            resbuf.Add(vVal)
+                            resbuf.Add(vEndVal)
                         End If
                     Next
-                    resbuf.Add(vVal)
+                    resbuf.Add(vEndVal)
                 End If
 
                 '１つのShapeオブジェクトに登録できるXDATA
@@ -820,7 +816,7 @@ Namespace NorroTec
                         resbuf.Add(vDbfVal)
                     End If
                 Next
-                resbuf.Add(vVal)
+                resbuf.Add(vEndVal)
 
             Catch ex As System.Exception
                 If Not resbuf Is Nothing Then

@@ -124,18 +124,18 @@ Public Class DlgShapeColor
             Dim oFld As Shapelib.DBFFieldData = m_arFieldData(nCurrentIndex)
             m_szCurrentField = oFld.field.name
 
-            Dim nWith As Integer = oFld.field.width, nDec As Integer = oFld.field.dec
+            Dim nWidth As Integer = oFld.field.width, nDec As Integer = oFld.field.dec
             Dim i As Integer
 
             ' Build a custom numeric format whose pattern is as long as the field width. Width 10
             ' with 2 decimals gives 7 '#' and ".00", so "{0:#######.00}"; width 5 with no decimals
             ' gives "{0:#####0}", whose last "0" keeps a zero bound from formatting as empty.
-            nWith = nWith - nDec - 1
+            nWidth = nWidth - nDec - 1
             If 0 < nDec Then
-                nWith = nWith - 1
+                nWidth = nWidth - 1
             End If
             m_szFormatString = "{0:"
-            For i = 0 To nWith
+            For i = 0 To nWidth
                 m_szFormatString = m_szFormatString + "#"
             Next
             If 0 < nDec Then
@@ -187,7 +187,7 @@ Public Class DlgShapeColor
                     ' adds 80-100.
                     Dim nCount As Integer = m_listValue.Count - 1
                     Dim st, ed, tmpEd As String
-                    Dim dwStartValue, dwEdValue, dwIncreaseValue As Double
+                    Dim dStartValue, dEndValue, dStepValue As Double
 
                     ' If m_listValue is empty, this index throws and the handler below shows the
                     ' error.
@@ -196,17 +196,17 @@ Public Class DlgShapeColor
                     tmpEd = ed
                     ' The assignments from String to Double are implicit conversions, so they
                     ' follow the current culture's number format.
-                    dwStartValue = st
-                    dwEdValue = ed
+                    dStartValue = st
+                    dEndValue = ed
                     ' The spin box minimum is 1, so this never divides by zero. With a count of 1
                     ' the loop below does not run and a single range from start to end is added.
-                    dwIncreaseValue = (dwEdValue - dwStartValue) / m_SpinColorNum.Value
-                    dwEdValue = dwStartValue
+                    dStepValue = (dEndValue - dStartValue) / m_SpinColorNum.Value
+                    dEndValue = dStartValue
                     Dim nIndex As Integer = 1
                     Dim exp As ShapeColorExpression
                     For i = 0 To m_SpinColorNum.Value - 2
-                        dwEdValue = dwEdValue + dwIncreaseValue
-                        ed = String.Format(m_szFormatString, dwEdValue)
+                        dEndValue = dEndValue + dStepValue
+                        ed = String.Format(m_szFormatString, dEndValue)
                         ' A range is skipped when both bounds format to the same text, for example
                         ' when the step is finer than the field's decimals allow. In that case the
                         ' list holds fewer rows than the spin count.
@@ -399,7 +399,7 @@ Public Class DlgShapeColor
         End Try
     End Sub
     '----------------------------------------------
-    Private Sub DlgShapeLayer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DlgShapeColor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
             ' Radio buttons and the spin box are set below. Without this flag, their handlers
@@ -544,7 +544,7 @@ Public Class DlgShapeColor
         Me.Close()
     End Sub
     '----------------------------------------------
-    Private Sub RadioLayer1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor1.CheckedChanged
+    Private Sub RadioColor1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor1.CheckedChanged
         Try
             If m_bInitDialog Then
                 Exit Sub
@@ -570,7 +570,7 @@ Public Class DlgShapeColor
         End Try
     End Sub
     '----------------------------------------------
-    Private Sub RadioLayer2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor2.CheckedChanged
+    Private Sub RadioColor2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_RadioColor2.CheckedChanged
         Try
             If m_bInitDialog Then
                 Exit Sub
