@@ -27,7 +27,7 @@ Namespace NorroTec
         '=========================================================================
         '　MenuGroup名を受け取り、MenuGroupを返す
         '=========================================================================
-        Private Function GetMenuGruop(ByVal szName As String) As AcadMenuGroup
+        Private Function GetMenuGroup(ByVal szName As String) As AcadMenuGroup
 
             Dim mgs As AcadMenuGroups
             mgs = Application.AcadApplication.MenuGroups
@@ -81,7 +81,7 @@ Namespace NorroTec
                 Dim fullName As String = module1.FullyQualifiedName
                 Dim baseDirectory As String = Path.GetDirectoryName(fullName) 'c:/xxx/appdir
 
-                MenuGroup = GetMenuGruop("ACAD")
+                MenuGroup = GetMenuGroup("ACAD")
                 If IsNothing(MenuGroup) Then
                     MsgBox("Error:MenuGroup not found. Please Load Acad menu.")
                     Return
@@ -141,7 +141,7 @@ Namespace NorroTec
             Try
                 ' Get menu-group
                 Dim MenuGroup As AcadMenuGroup
-                MenuGroup = GetMenuGruop("ACAD")
+                MenuGroup = GetMenuGroup("ACAD")
                 If IsNothing(MenuGroup) Then
                     MsgBox("Error:MenuGroup not found. Please Load Acad menu.")
                     Return
@@ -303,9 +303,9 @@ Namespace NorroTec
                     Dim szMsg As String
                     Acadlib.AcadApi.AcadPrompt(vbCrLf & szDwgTitle & " の属性タイトル情報")
                     'dictionary of dbftitle
-                    Dim DbfTilteObj As ObjectId = acNOD.GetAt(szDbfTagName)
+                    Dim DbfTitleObj As ObjectId = acNOD.GetAt(szDbfTagName)
                     Dim DbfTitle As DBDictionary = CType(acTrans.GetObject( _
-                        DbfTilteObj, OpenMode.ForRead), DBDictionary)
+                        DbfTitleObj, OpenMode.ForRead), DBDictionary)
                     ' Only sub-dictionaries are listed, each one field keyed by its name; any
                     ' other entry under the tag is skipped.
                     For Each de As DBDictionaryEntry In DbfTitle
