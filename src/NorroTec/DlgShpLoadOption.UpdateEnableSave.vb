@@ -52,11 +52,11 @@ Partial Public Class DlgShpLoadOption
 
             Dim nShapeNum As Integer 'オブジェクト数
             Dim xMin(3), xMax(3) As Double 'バウンディングボックス
-            Dim projection As String
-            projection = String.Empty
+            Dim szShapeTypeString As String
+            szShapeTypeString = String.Empty
 
             ' Shapelibで，.shp/.shxヘッダ読み込み
-            If Not ReadSHPFileHeader(szShpPath, nShapeNum, m_nShapeType, projection, xMin, xMax) Then Exit Try
+            If Not ReadSHPFileHeader(szShpPath, nShapeNum, m_nShapeType, szShapeTypeString, xMin, xMax) Then Exit Try
             If m_nShapeType = ShapeType.SHPT_NULL Then
                 If bDisplayMsg = True Then
                     MsgBox(My.Resources.Resources.IDS_ERR_SHAPETYPE_NULL)
@@ -75,9 +75,9 @@ Partial Public Class DlgShpLoadOption
             ' earlier on leaves the previous fields in place.
             m_arDBFFieldData.Clear() 'フィールド初期化
 
-            Dim zerofieldnum As String 'フィールドの数
+            Dim szFieldNum As String 'フィールドの数
 
-            zerofieldnum = My.Resources.Resources.IDS_INFO_ZERO_FIELD
+            szFieldNum = My.Resources.Resources.IDS_INFO_ZERO_FIELD
             Dim dbfFile As String = System.IO.Path.ChangeExtension(szShpPath, "dbf")
 
             If System.IO.File.Exists(dbfFile) = True Then ' dbfファイルがある場合
@@ -141,7 +141,7 @@ Partial Public Class DlgShpLoadOption
 
                 ' The general page shows the field count. Without a .dbf it shows the resource
                 ' text set above instead.
-                zerofieldnum = nFieldNum.ToString()
+                szFieldNum = nFieldNum.ToString()
             Else
                 m_bExistDbf = False
                 ' Without a .dbf and without messages, loading goes on silently. The field list is
@@ -162,7 +162,7 @@ Partial Public Class DlgShpLoadOption
 
             ' The pages are filled before the Enable routines run, because those routines read the
             ' check and selection states of the filled controls.
-            Update_GeneralPage(szShpPath, m_nShapeType, projection, nShapeNum, zerofieldnum, xMin, xMax)
+            Update_GeneralPage(szShpPath, m_nShapeType, szShapeTypeString, nShapeNum, szFieldNum, xMin, xMax)
             Update_AttribPage(m_arDBFFieldData, m_nShapeType)
             Update_LabelPage(m_arDBFFieldData)
 

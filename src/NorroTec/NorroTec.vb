@@ -284,11 +284,11 @@ Namespace NorroTec
                 Exit Sub
             End If
             'データの読み込み
-            Dim szDwgTitle As String = System.IO.Path.GetFileNameWithoutExtension(m_szSHPFilename)
+            Dim szShpTitle As String = System.IO.Path.GetFileNameWithoutExtension(m_szSHPFilename)
             ' The drawing stores field definitions under the shapefile's base name, e.g.
             ' C:\map\roads.shp gives "__DBFTAG_roads", so two files with the same base name share
             ' one entry.
-            Dim szDbfTagName As String = "__DBFTAG_" & szDwgTitle
+            Dim szDbfTagName As String = "__DBFTAG_" & szShpTitle
             Dim db As Database = HostApplicationServices.WorkingDatabase
             ' The transaction only reads; Commit ends it, and Finally disposes it on every path.
             Dim acTrans = db.TransactionManager.StartTransaction()
@@ -301,7 +301,7 @@ Namespace NorroTec
                 ' message names the file.
                 If acNOD.Contains(szDbfTagName) Then
                     Dim szMsg As String
-                    Acadlib.AcadApi.AcadPrompt(vbCrLf & szDwgTitle & " の属性タイトル情報")
+                    Acadlib.AcadApi.AcadPrompt(vbCrLf & szShpTitle & " の属性タイトル情報")
                     'dictionary of dbftitle
                     Dim DbfTitleObj As ObjectId = acNOD.GetAt(szDbfTagName)
                     Dim DbfTitle As DBDictionary = CType(acTrans.GetObject( _
@@ -359,7 +359,7 @@ Namespace NorroTec
                         End If
                     Next
                 Else
-                    Acadlib.AcadApi.AcadPrompt(vbCrLf & String.Format(My.Resources.IDS_ERR_NOD_NOTHING_DWG, szDwgTitle))
+                    Acadlib.AcadApi.AcadPrompt(vbCrLf & String.Format(My.Resources.IDS_ERR_NOD_NOTHING_DWG, szShpTitle))
                 End If
                 acTrans.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
