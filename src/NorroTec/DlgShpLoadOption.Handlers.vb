@@ -14,7 +14,7 @@ Partial Public Class DlgShpLoadOption
 	Private Sub DlgShpLoadOption_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
 	Handles MyBase.Load
 		Dim position As String
-		Dim override_tab_index As Integer
+		Dim labelTabIndex As Integer
 		Dim hatchList As New Collection
 		Dim textStyleList As New Collection
 		Dim hatchPatternMinimumPropery As New HatchPatternMinimumProperty
@@ -36,11 +36,11 @@ Partial Public Class DlgShpLoadOption
 
 			m_BtnLayer.Visible = False
 			m_BtnColor.Visible = False
-			override_tab_index = TabControl1.TabPages.IndexOf(m_TabPageCreateText)
+			labelTabIndex = TabControl1.TabPages.IndexOf(m_TabPageCreateText)
 			' IndexOf gives -1 when the page is absent, and this check keeps RemoveAt from
 			' throwing.
-			If (0 <= override_tab_index) Then
-				TabControl1.TabPages.RemoveAt(override_tab_index)
+			If (0 <= labelTabIndex) Then
+				TabControl1.TabPages.RemoveAt(labelTabIndex)
 			End If
 			TabControl1.SelectedIndex = 0
 
@@ -200,7 +200,7 @@ Partial Public Class DlgShpLoadOption
 		Dim path_new As String
 		Dim path_old As String
 		Dim minimumSize As Double
-		Dim minimumGap As Double
+		Dim textHeight As Double
 		Dim minimumHeight As Double
 		Dim minimumWidth As Double
 
@@ -240,10 +240,9 @@ Partial Public Class DlgShpLoadOption
 						If minimumHeight <= 0 Then minimumHeight = minimumWidth
 						minimumSize = Math.Min(minimumWidth, minimumHeight) / 5.0#
 						m_EditHatchScale.Text = String.Format("{0:0.######}", minimumSize)
-						minimumGap = minimumHeight / 5.0#
-						m_EditAttdefHeight.Text = String.Format("{0:0.######}", minimumGap)
-						minimumGap = minimumHeight / 5.0#
-						m_EditTextHeight.Text = String.Format("{0:0.######}", minimumGap)
+						textHeight = minimumHeight / 5.0#
+						m_EditAttdefHeight.Text = String.Format("{0:0.######}", textHeight)
+						m_EditTextHeight.Text = String.Format("{0:0.######}", textHeight)
 					End If
 				End If
 
@@ -281,7 +280,7 @@ Partial Public Class DlgShpLoadOption
 	Private Sub CmbPath_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) _
 	Handles m_CmbPath.SelectionChangeCommitted
 		Dim minimumSize As Double
-		Dim minimumGap As Double
+		Dim textHeight As Double
 		Dim minimumHeight As Double
 		Dim minimumWidth As Double
 		Dim path As String
@@ -318,10 +317,9 @@ Partial Public Class DlgShpLoadOption
 						If minimumHeight <= 0 Then minimumHeight = minimumWidth
 						minimumSize = Math.Min(minimumWidth, minimumHeight) / 5.0#
 						m_EditHatchScale.Text = String.Format("{0:0.######}", minimumSize)
-						minimumGap = minimumHeight / 5.0#
-						m_EditAttdefHeight.Text = String.Format("{0:0.######}", minimumGap)
-						minimumGap = minimumHeight / 5.0#
-						m_EditTextHeight.Text = String.Format("{0:0.######}", minimumGap)
+						textHeight = minimumHeight / 5.0#
+						m_EditAttdefHeight.Text = String.Format("{0:0.######}", textHeight)
+						m_EditTextHeight.Text = String.Format("{0:0.######}", textHeight)
 					End If
 				End If
 				If Not Update_AllPages(m_CmbPath.Text, True) _
