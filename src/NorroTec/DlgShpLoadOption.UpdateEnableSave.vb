@@ -540,20 +540,20 @@ Partial Public Class DlgShpLoadOption
             Mode2Pos = 0
             Select Case hmode
                 Case Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextCenter
-                    Mode2Pos = &H20
+                    Mode2Pos = TextPositionProperty.POS_HORZ_CENTER
                 Case Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextRight
-                    Mode2Pos = &H40
+                    Mode2Pos = TextPositionProperty.POS_HORZ_RIGHT
                 Case Else
-                    Mode2Pos = &H10
+                    Mode2Pos = TextPositionProperty.POS_HORZ_LEFT
             End Select
 
             Select Case vmode
                 Case Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextVerticalMid
-                    Mode2Pos = Mode2Pos Or &H2
+                    Mode2Pos = Mode2Pos Or TextPositionProperty.POS_VERT_MIDDLE
                 Case Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextBottom
-                    Mode2Pos = Mode2Pos Or &H4
+                    Mode2Pos = Mode2Pos Or TextPositionProperty.POS_VERT_BELOW
                 Case Else
-                    Mode2Pos = Mode2Pos Or &H1
+                    Mode2Pos = Mode2Pos Or TextPositionProperty.POS_VERT_ABOVE
             End Select
 
         Catch e As System.Exception
@@ -576,18 +576,18 @@ Partial Public Class DlgShpLoadOption
             Dim hflg As Integer = posFlg And &HF0
 
             Select Case hflg
-                Case &H20
+                Case TextPositionProperty.POS_HORZ_CENTER
                     hmode = Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextCenter
-                Case &H40
+                Case TextPositionProperty.POS_HORZ_RIGHT
                     hmode = Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextRight
                 Case Else
                     hmode = Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextLeft
             End Select
 
             Select Case posFlg And &HF
-                Case &H2
+                Case TextPositionProperty.POS_VERT_MIDDLE
                     vmode = Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextVerticalMid
-                Case &H4
+                Case TextPositionProperty.POS_VERT_BELOW
                     vmode = Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextBottom
                 Case Else
                     vmode = Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextTop

@@ -146,9 +146,9 @@ Public Class DlgTextPosition
         ' 垂直位置
         Select Case m_oTextPosition.vertical_justify()
             ' Only 4 and 2 map to bottom and middle. Every other value shows as top.
-            Case 4
+            Case TextPositionProperty.POS_VERT_BELOW
                 m_RadioVBelow.Checked = True
-            Case 2
+            Case TextPositionProperty.POS_VERT_MIDDLE
                 m_RadioVMiddle.Checked = True
             Case 3
                 m_RadioVAbove.Checked = True
@@ -159,9 +159,9 @@ Public Class DlgTextPosition
         Dim hj As Byte = m_oTextPosition.horizontal_justify()
         ' Horizontal justification uses the flags 64 for right and 32 for center. Any other value
         ' shows as left.
-        If hj = 64 Then
+        If hj = TextPositionProperty.POS_HORZ_RIGHT Then
             m_RadioHRight.Checked = True
-        ElseIf hj = 32 Then
+        ElseIf hj = TextPositionProperty.POS_HORZ_CENTER Then
             m_RadioHCenter.Checked = True
         Else
             m_RadioHLeft.Checked = True
@@ -217,22 +217,22 @@ Public Class DlgTextPosition
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim mlt1 As TextPositionProperty.MultiTextStack
         ' クラス値に変換する
-        Dim vj As Byte
+        Dim justify As Byte
         ' The vertical code (4, 2 or 1) and the horizontal flag (64, 32 or 16) are combined into
         ' one byte. For example, bottom and center give 4 Or 32 = 36.
         If Me.m_RadioVBelow.Checked = True Then
-            vj = 4
+            justify = TextPositionProperty.POS_VERT_BELOW
         ElseIf Me.m_RadioVMiddle.Checked = True Then
-            vj = 2
+            justify = TextPositionProperty.POS_VERT_MIDDLE
         ElseIf Me.m_RadioVAbove.Checked = True Then
-            vj = 1
+            justify = TextPositionProperty.POS_VERT_ABOVE
         End If
         If Me.m_RadioHRight.Checked = True Then
-            vj = vj Or CByte(64)
+            justify = justify Or TextPositionProperty.POS_HORZ_RIGHT
         ElseIf Me.m_RadioHCenter.Checked = True Then
-            vj = vj Or CByte(32)
+            justify = justify Or TextPositionProperty.POS_HORZ_CENTER
         ElseIf Me.m_RadioHLeft.Checked = True Then
-            vj = vj Or CByte(16)
+            justify = justify Or TextPositionProperty.POS_HORZ_LEFT
         End If
 
         Dim tp As TextPositionProperty.TextPositionInBoundBlock
@@ -263,7 +263,7 @@ Public Class DlgTextPosition
         End If
         ' The result is written back into the object held by text_position. Load reads that
         ' object, so a caller must assign it before showing the dialog.
-        m_oTextPosition.justify = vj
+        m_oTextPosition.justify = justify
         m_oTextPosition.position = tp
         m_oTextPosition.stack = mlt1
 
