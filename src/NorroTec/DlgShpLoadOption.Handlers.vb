@@ -17,7 +17,7 @@ Partial Public Class DlgShpLoadOption
 		Dim labelTabIndex As Integer
 		Dim hatchList As New Collection
 		Dim textStyleList As New Collection
-		Dim hatchPatternMinimumPropery As New HatchPatternMinimumProperty
+		Dim hatchPatternMinimumProperty As New HatchPatternMinimumProperty
 		Dim textPositionProperty As New TextPositionProperty
 		Dim textStyleMinimumProperty As New TextStyleMinimumProperty
 		Dim regform As New FormPosition
@@ -49,24 +49,24 @@ Partial Public Class DlgShpLoadOption
 			For Each item As String In m_oOptionValue.mru
 				' MRU entries that fail IsValidShp are left out of the list.
 				If IsValidShp(item) Then
-					m_CmbPath.Items.Add(CType(item, String))
+					m_CmbPath.Items.Add(item)
 				End If
 			Next
 			Call AcadApi.GetHatchPatternInfo(hatchList, "acad.pat")
-			For Each hatchPatternMinimumPropery In hatchList
-				m_CmbHatch.Items.Add(CType(hatchPatternMinimumPropery.name, String))
+			For Each hatchPatternMinimumProperty In hatchList
+				m_CmbHatch.Items.Add(hatchPatternMinimumProperty.name)
 			Next
 			Call AcadApi.GetTextStyleInfo(textStyleList)
 			' One style list feeds both the attribute and the label combo, so both show the same
 			' entries in the same order.
 			For Each textStyleMinimumProperty In textStyleList
-				m_CmbAttdefStyle.Items.Add(CType(textStyleMinimumProperty.stylename, String))
-				m_CmbTextStyle.Items.Add(CType(textStyleMinimumProperty.stylename, String))
+				m_CmbAttdefStyle.Items.Add(textStyleMinimumProperty.stylename)
+				m_CmbTextStyle.Items.Add(textStyleMinimumProperty.stylename)
 			Next
 			'TextPositionProperty.alignStrings -> ComboBox
 			For Each position In textPositionProperty.alignStrings
-				m_CmbAttdefPos.Items.Add(CType(position, String))
-				m_CmbTextPos.Items.Add(CType(position, String))
+				m_CmbAttdefPos.Items.Add(position)
+				m_CmbTextPos.Items.Add(position)
 			Next
 
 			' A saved file missing from the shown MRU entries is replaced by the first entry. With

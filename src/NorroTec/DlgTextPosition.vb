@@ -44,10 +44,10 @@ Public Class DlgTextPosition
         yin = m_PBoxTextPos.Location.Y
         ' With the picture box at (365, 47) and 200 x 200, the anchors are x = 365, 465 or 565 and
         ' y = 47, 147 or 247.
-        ymid = CInt(m_PBoxTextPos.Location.Y + CDbl(m_PBoxTextPos.Size.Height) / 2.0#)
+        ymid = CInt(m_PBoxTextPos.Location.Y + m_PBoxTextPos.Size.Height / 2.0#)
         ybt = m_PBoxTextPos.Location.Y + m_PBoxTextPos.Size.Height
         xin = m_PBoxTextPos.Location.X
-        xmid = CInt(m_PBoxTextPos.Location.X + CDbl(m_PBoxTextPos.Size.Width) / 2.0#)
+        xmid = CInt(m_PBoxTextPos.Location.X + m_PBoxTextPos.Size.Width / 2.0#)
         xrt = m_PBoxTextPos.Location.X + m_PBoxTextPos.Size.Width
         If Me.m_RadioTopLeft.Checked = True Then
             m_insPos.X = xin
