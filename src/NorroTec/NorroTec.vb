@@ -176,8 +176,7 @@ Namespace NorroTec
         Public Sub Terminate() Implements Autodesk.AutoCAD.Runtime.IExtensionApplication.Terminate
             Try
                 ' save toolbar-status
-                Dim MyInt As Integer = CType(m_toolbarDockStatus, Integer)
-                My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_DOCKSTATUS, MyInt)
+                My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_DOCKSTATUS, CType(m_toolbarDockStatus, Integer))
                 My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_FLOATROWS, m_toolbarFloatingRows)
                 ' save toolbar-metrics
                 m_toolbarPos.RegSave("toolbar")
@@ -196,7 +195,6 @@ Namespace NorroTec
         ''' </summary>
         Private m_szSHPFilename As String   'SHPファイル名
         Private m_bLoaded As Boolean = False 'ファイル読み込み済みフラグ
-        Private m_formPos As WelviDorlib.FormPosition
 
         Public ReadOnly Property shpfilename() As String
             Get

@@ -111,12 +111,9 @@ Public Class NorroTecConfig
 
     ' For Registry only
     Public Sub RegSave()
-        Dim intValue As Integer
-
         Try
             ' Stored as integer text so that RegLoad can parse it back with Convert.ToInt32.
-            intValue = System.Convert.ToInt32(m_toolbarDockStatus)
-            My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_DOCKSTATUS, intValue.ToString)
+            My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_DOCKSTATUS, System.Convert.ToInt32(m_toolbarDockStatus).ToString)
             My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_FLOATROWS, m_toolbarFloatingRows.ToString)
 
             ' Save Document mode Layer Enable/Disable Setting

@@ -682,7 +682,6 @@ Public Class ShapeLoadOption
         Dim reg As Microsoft.Win32.RegistryKey = Nothing
         Try
             Dim regChild As Microsoft.Win32.RegistryKey = Nothing
-            Dim regChild2 As Microsoft.Win32.RegistryKey = Nothing
             Dim szValue As String
             Dim keys As String()
             Dim szKey As String
@@ -853,7 +852,6 @@ Public Class ShapeLoadOption
         Dim reg As Microsoft.Win32.RegistryKey = Nothing
         Try
             Dim regChild As Microsoft.Win32.RegistryKey = Nothing
-            Dim regChild2 As Microsoft.Win32.RegistryKey = Nothing
             Dim szValue As String
             Dim nValue As Integer
             Dim i As Integer
