@@ -495,33 +495,33 @@ Partial Public Class DlgShpLoadOption
 	Handles m_BtnAttribPos.Click, m_BtnTextPos.Click
 		Try
 			Dim dlg As New DlgTextPosition
-			Dim shapeProperty As New TextPositionProperty
+			Dim positionProperty As New TextPositionProperty
 			If (sender Is m_BtnAttribPos) Then
-				shapeProperty.justify = Mode2Pos(m_oOptionValue.attdefStyleProperty.horizontalmode, _
+				positionProperty.justify = Mode2Pos(m_oOptionValue.attdefStyleProperty.horizontalmode, _
 				m_oOptionValue.attdefStyleProperty.verticalmode)
-				shapeProperty.stack = m_oOptionValue.attdefStack
-				shapeProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbAttdefPos.Text)
+				positionProperty.stack = m_oOptionValue.attdefStack
+				positionProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbAttdefPos.Text)
 			ElseIf (sender Is m_BtnTextPos) Then
-				shapeProperty.justify = Mode2Pos(m_oOptionValue.textStyleProperty.horizontalmode, _
+				positionProperty.justify = Mode2Pos(m_oOptionValue.textStyleProperty.horizontalmode, _
 				m_oOptionValue.textStyleProperty.verticalmode)
-				shapeProperty.stack = m_oOptionValue.textStack
-				shapeProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbTextPos.Text)
+				positionProperty.stack = m_oOptionValue.textStack
+				positionProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbTextPos.Text)
 			End If
-			dlg.text_position = shapeProperty
+			dlg.text_position = positionProperty
 			If (dlg.ShowDialog = DialogResult.OK) Then
-				shapeProperty = dlg.text_position
+				positionProperty = dlg.text_position
 				If (sender Is m_BtnAttribPos) Then
-					m_oOptionValue.attdefPosition = shapeProperty.position
-					m_oOptionValue.attdefStack = shapeProperty.stack
-					Pos2Mode(shapeProperty.justify, m_oOptionValue.attdefStyleProperty.horizontalmode, _
+					m_oOptionValue.attdefPosition = positionProperty.position
+					m_oOptionValue.attdefStack = positionProperty.stack
+					Pos2Mode(positionProperty.justify, m_oOptionValue.attdefStyleProperty.horizontalmode, _
 					m_oOptionValue.attdefStyleProperty.verticalmode)
-					m_CmbAttdefPos.Text = shapeProperty.GetAlignString()
+					m_CmbAttdefPos.Text = positionProperty.GetAlignString()
 				ElseIf (sender Is m_BtnTextPos) Then
-					m_oOptionValue.textPosition = shapeProperty.position
-					m_oOptionValue.textStack = shapeProperty.stack
-					Pos2Mode(shapeProperty.justify, m_oOptionValue.textStyleProperty.horizontalmode, _
+					m_oOptionValue.textPosition = positionProperty.position
+					m_oOptionValue.textStack = positionProperty.stack
+					Pos2Mode(positionProperty.justify, m_oOptionValue.textStyleProperty.horizontalmode, _
 					m_oOptionValue.textStyleProperty.verticalmode)
-					m_CmbTextPos.Text = shapeProperty.GetAlignString()
+					m_CmbTextPos.Text = positionProperty.GetAlignString()
 				End If
 
 			End If

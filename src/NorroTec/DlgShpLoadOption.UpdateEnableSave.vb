@@ -127,11 +127,11 @@ Partial Public Class DlgShpLoadOption
                     Next
 
 
-                    For Each sCOlorExp As ShapeColorExpression In m_oOptionValue.shapeColorExp
-                        If sCOlorExp.fieldData Is Nothing Then
+                    For Each sColorExp As ShapeColorExpression In m_oOptionValue.shapeColorExp
+                        If sColorExp.fieldData Is Nothing Then
                             For Each fieldData As Shapelib.DBFFieldData In m_arDBFFieldData
                                 If fieldData.field.name = m_oOptionValue.currentFieldName Then
-                                    sCOlorExp.fieldData = fieldData
+                                    sColorExp.fieldData = fieldData
                                     Exit For
                                 End If
                             Next

@@ -234,18 +234,18 @@ Namespace NorroTec
                     Exit Sub 'キャンセル
                 End If
 
-                Dim btmp As Boolean = False
+                Dim bResult As Boolean = False
 
                 ' The attribute table is read only when a file with the same path and a .dbf
                 ' extension exists, e.g. roads.shp with roads.dbf.
                 Dim szDbName As String = System.IO.Path.ChangeExtension(m_szSHPFilename, "dbf")
                 If System.IO.File.Exists(szDbName) = True Then
-                    btmp = WelviDorlib.ReadSHPandDBFFile(m_szSHPFilename, lo)
+                    bResult = WelviDorlib.ReadSHPandDBFFile(m_szSHPFilename, lo)
                 Else
-                    btmp = WelviDorlib.ReadSHPFile(m_szSHPFilename, lo)
+                    bResult = WelviDorlib.ReadSHPFile(m_szSHPFilename, lo)
                 End If
                 Dim szmsg As String
-                If btmp Then
+                If bResult Then
                     szmsg = vbCrLf & m_szSHPFilename & My.Resources.IDS_SHPFILE_LOADOK
                     m_bLoaded = True
                 Else
