@@ -271,10 +271,6 @@ Namespace NorroTec
         '*************************************************************
         <CommandMethod("PDLISTDBFHEADER")> _
         Public Sub PDLISTDBFHEADERCommand()
-            Try
-            Catch ex As System.Exception
-                Call WelviDorlib.ErrMsgBox("PDLISTDBFHEADERCommand", ex.Message, My.Resources.IDS_ERR_CAPTION_RUNTIME, MessageBoxIcon.Warning, MessageBoxButtons.OK)
-            End Try
             ' Requires that the last PDS2A on this instance loaded its file; a failed load sets
             ' m_bLoaded back to False.
             If m_bLoaded = False Then
