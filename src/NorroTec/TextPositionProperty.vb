@@ -118,28 +118,20 @@ Namespace NorroTec
             Select Case m_eBoundBlockMode
                 Case TextPositionInBoundBlock.TPBB_TC
                     str = My.Resources.Resources.IDS_ALIGN_TC
-                    Exit Select
                 Case TextPositionInBoundBlock.TPBB_TR
                     str = My.Resources.Resources.IDS_ALIGN_TR
-                    Exit Select
                 Case TextPositionInBoundBlock.TPBB_ML
                     str = My.Resources.Resources.IDS_ALIGN_ML
-                    Exit Select
                 Case TextPositionInBoundBlock.TPBB_MC
                     str = My.Resources.Resources.IDS_ALIGN_MC
-                    Exit Select
                 Case TextPositionInBoundBlock.TPBB_MR
                     str = My.Resources.Resources.IDS_ALIGN_MR
-                    Exit Select
                 Case TextPositionInBoundBlock.TPBB_BL
                     str = My.Resources.Resources.IDS_ALIGN_BL
-                    Exit Select
                 Case TextPositionInBoundBlock.TPBB_BC
                     str = My.Resources.Resources.IDS_ALIGN_BC
-                    Exit Select
                 Case TextPositionInBoundBlock.TPBB_BR
                     str = My.Resources.Resources.IDS_ALIGN_BR
-                    Exit Select
                 Case Else
                     str = My.Resources.Resources.IDS_ALIGN_TL
             End Select
@@ -155,28 +147,20 @@ Namespace NorroTec
             Select Case (str)
                 Case My.Resources.Resources.IDS_ALIGN_TC
                     eMode = TextPositionInBoundBlock.TPBB_TC
-                    Exit Select
                 Case My.Resources.Resources.IDS_ALIGN_TR
                     eMode = TextPositionInBoundBlock.TPBB_TR
-                    Exit Select
                 Case My.Resources.Resources.IDS_ALIGN_ML
                     eMode = TextPositionInBoundBlock.TPBB_ML
-                    Exit Select
                 Case My.Resources.Resources.IDS_ALIGN_MC
                     eMode = TextPositionInBoundBlock.TPBB_MC
-                    Exit Select
                 Case My.Resources.Resources.IDS_ALIGN_MR
                     eMode = TextPositionInBoundBlock.TPBB_MR
-                    Exit Select
                 Case My.Resources.Resources.IDS_ALIGN_BL
                     eMode = TextPositionInBoundBlock.TPBB_BL
-                    Exit Select
                 Case My.Resources.Resources.IDS_ALIGN_BC
                     eMode = TextPositionInBoundBlock.TPBB_BC
-                    Exit Select
                 Case My.Resources.Resources.IDS_ALIGN_BR
                     eMode = TextPositionInBoundBlock.TPBB_BR
-                    Exit Select
                 Case Else
                     eMode = TextPositionInBoundBlock.TPBB_TL
             End Select
