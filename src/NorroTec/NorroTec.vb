@@ -27,7 +27,7 @@ Namespace NorroTec
         '=========================================================================
         '　MenuGroup名を受け取り、MenuGroupを返す
         '=========================================================================
-        Private Function GetMenuGruop(ByVal szName As String) As AcadMenuGroup
+        Private Function GetMenuGroup(ByVal szName As String) As AcadMenuGroup
 
             Dim mgs As AcadMenuGroups
             mgs = Application.AcadApplication.MenuGroups
@@ -81,7 +81,7 @@ Namespace NorroTec
                 Dim fullName As String = module1.FullyQualifiedName
                 Dim baseDirectory As String = Path.GetDirectoryName(fullName) 'c:/xxx/appdir
 
-                MenuGroup = GetMenuGruop("ACAD")
+                MenuGroup = GetMenuGroup("ACAD")
                 If IsNothing(MenuGroup) Then
                     MsgBox("Error:MenuGroup not found. Please Load Acad menu.")
                     Return
@@ -141,7 +141,7 @@ Namespace NorroTec
             Try
                 ' Get menu-group
                 Dim MenuGroup As AcadMenuGroup
-                MenuGroup = GetMenuGruop("ACAD")
+                MenuGroup = GetMenuGroup("ACAD")
                 If IsNothing(MenuGroup) Then
                     MsgBox("Error:MenuGroup not found. Please Load Acad menu.")
                     Return
@@ -176,8 +176,7 @@ Namespace NorroTec
         Public Sub Terminate() Implements Autodesk.AutoCAD.Runtime.IExtensionApplication.Terminate
             Try
                 ' save toolbar-status
-                Dim MyInt As Integer = CType(m_toolbarDockStatus, Integer)
-                My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_DOCKSTATUS, MyInt)
+                My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_DOCKSTATUS, CType(m_toolbarDockStatus, Integer))
                 My.Computer.Registry.SetValue(My.Resources.IDS_REG_KEY, My.Resources.IDS_REG_ENTRY_FLOATROWS, m_toolbarFloatingRows)
                 ' save toolbar-metrics
                 m_toolbarPos.RegSave("toolbar")
@@ -196,7 +195,6 @@ Namespace NorroTec
         ''' </summary>
         Private m_szSHPFilename As String   'SHPファイル名
         Private m_bLoaded As Boolean = False 'ファイル読み込み済みフラグ
-        Private m_formPos As WelviDorlib.FormPosition
 
         Public ReadOnly Property shpfilename() As String
             Get
@@ -236,18 +234,18 @@ Namespace NorroTec
                     Exit Sub 'キャンセル
                 End If
 
-                Dim btmp As Boolean = False
+                Dim bResult As Boolean = False
 
                 ' The attribute table is read only when a file with the same path and a .dbf
                 ' extension exists, e.g. roads.shp with roads.dbf.
                 Dim szDbName As String = System.IO.Path.ChangeExtension(m_szSHPFilename, "dbf")
                 If System.IO.File.Exists(szDbName) = True Then
-                    btmp = WelviDorlib.ReadSHPandDBFFile(m_szSHPFilename, lo)
+                    bResult = WelviDorlib.ReadSHPandDBFFile(m_szSHPFilename, lo)
                 Else
-                    btmp = WelviDorlib.ReadSHPFile(m_szSHPFilename, lo)
+                    bResult = WelviDorlib.ReadSHPFile(m_szSHPFilename, lo)
                 End If
                 Dim szmsg As String
-                If btmp Then
+                If bResult Then
                     szmsg = vbCrLf & m_szSHPFilename & My.Resources.IDS_SHPFILE_LOADOK
                     m_bLoaded = True
                 Else
@@ -273,10 +271,6 @@ Namespace NorroTec
         '*************************************************************
         <CommandMethod("PDLISTDBFHEADER")> _
         Public Sub PDLISTDBFHEADERCommand()
-            Try
-            Catch ex As System.Exception
-                Call WelviDorlib.ErrMsgBox("PDLISTDBFHEADERCommand", ex.Message, My.Resources.IDS_ERR_CAPTION_RUNTIME, MessageBoxIcon.Warning, MessageBoxButtons.OK)
-            End Try
             ' Requires that the last PDS2A on this instance loaded its file; a failed load sets
             ' m_bLoaded back to False.
             If m_bLoaded = False Then
@@ -284,11 +278,11 @@ Namespace NorroTec
                 Exit Sub
             End If
             'データの読み込み
-            Dim szDwgTitle As String = System.IO.Path.GetFileNameWithoutExtension(m_szSHPFilename)
+            Dim szShpTitle As String = System.IO.Path.GetFileNameWithoutExtension(m_szSHPFilename)
             ' The drawing stores field definitions under the shapefile's base name, e.g.
             ' C:\map\roads.shp gives "__DBFTAG_roads", so two files with the same base name share
             ' one entry.
-            Dim szDbfTagName As String = "__DBFTAG_" & szDwgTitle
+            Dim szDbfTagName As String = "__DBFTAG_" & szShpTitle
             Dim db As Database = HostApplicationServices.WorkingDatabase
             ' The transaction only reads; Commit ends it, and Finally disposes it on every path.
             Dim acTrans = db.TransactionManager.StartTransaction()
@@ -301,11 +295,11 @@ Namespace NorroTec
                 ' message names the file.
                 If acNOD.Contains(szDbfTagName) Then
                     Dim szMsg As String
-                    Acadlib.AcadApi.AcadPrompt(vbCrLf & szDwgTitle & " の属性タイトル情報")
+                    Acadlib.AcadApi.AcadPrompt(vbCrLf & szShpTitle & " の属性タイトル情報")
                     'dictionary of dbftitle
-                    Dim DbfTilteObj As ObjectId = acNOD.GetAt(szDbfTagName)
+                    Dim DbfTitleObj As ObjectId = acNOD.GetAt(szDbfTagName)
                     Dim DbfTitle As DBDictionary = CType(acTrans.GetObject( _
-                        DbfTilteObj, OpenMode.ForRead), DBDictionary)
+                        DbfTitleObj, OpenMode.ForRead), DBDictionary)
                     ' Only sub-dictionaries are listed, each one field keyed by its name; any
                     ' other entry under the tag is skipped.
                     For Each de As DBDictionaryEntry In DbfTitle
@@ -359,7 +353,7 @@ Namespace NorroTec
                         End If
                     Next
                 Else
-                    Acadlib.AcadApi.AcadPrompt(vbCrLf & String.Format(My.Resources.IDS_ERR_NOD_NOTHING_DWG, szDwgTitle))
+                    Acadlib.AcadApi.AcadPrompt(vbCrLf & String.Format(My.Resources.IDS_ERR_NOD_NOTHING_DWG, szShpTitle))
                 End If
                 acTrans.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception

@@ -14,10 +14,10 @@ Partial Public Class DlgShpLoadOption
 	Private Sub DlgShpLoadOption_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
 	Handles MyBase.Load
 		Dim position As String
-		Dim override_tab_index As Integer
+		Dim labelTabIndex As Integer
 		Dim hatchList As New Collection
 		Dim textStyleList As New Collection
-		Dim hatchPatternMinimumPropery As New HatchPatternMinimumProperty
+		Dim hatchPatternMinimumProperty As New HatchPatternMinimumProperty
 		Dim textPositionProperty As New TextPositionProperty
 		Dim textStyleMinimumProperty As New TextStyleMinimumProperty
 		Dim regform As New FormPosition
@@ -36,11 +36,11 @@ Partial Public Class DlgShpLoadOption
 
 			m_BtnLayer.Visible = False
 			m_BtnColor.Visible = False
-			override_tab_index = TabControl1.TabPages.IndexOf(m_TabPageCreateText)
+			labelTabIndex = TabControl1.TabPages.IndexOf(m_TabPageCreateText)
 			' IndexOf gives -1 when the page is absent, and this check keeps RemoveAt from
 			' throwing.
-			If (0 <= override_tab_index) Then
-				TabControl1.TabPages.RemoveAt(override_tab_index)
+			If (0 <= labelTabIndex) Then
+				TabControl1.TabPages.RemoveAt(labelTabIndex)
 			End If
 			TabControl1.SelectedIndex = 0
 
@@ -49,24 +49,24 @@ Partial Public Class DlgShpLoadOption
 			For Each item As String In m_oOptionValue.mru
 				' MRU entries that fail IsValidShp are left out of the list.
 				If IsValidShp(item) Then
-					m_CmbPath.Items.Add(CType(item, String))
+					m_CmbPath.Items.Add(item)
 				End If
 			Next
 			Call AcadApi.GetHatchPatternInfo(hatchList, "acad.pat")
-			For Each hatchPatternMinimumPropery In hatchList
-				m_CmbHatch.Items.Add(CType(hatchPatternMinimumPropery.name, String))
+			For Each hatchPatternMinimumProperty In hatchList
+				m_CmbHatch.Items.Add(hatchPatternMinimumProperty.name)
 			Next
 			Call AcadApi.GetTextStyleInfo(textStyleList)
 			' One style list feeds both the attribute and the label combo, so both show the same
 			' entries in the same order.
 			For Each textStyleMinimumProperty In textStyleList
-				m_CmbAttdefStyle.Items.Add(CType(textStyleMinimumProperty.stylename, String))
-				m_CmbTextStyle.Items.Add(CType(textStyleMinimumProperty.stylename, String))
+				m_CmbAttdefStyle.Items.Add(textStyleMinimumProperty.stylename)
+				m_CmbTextStyle.Items.Add(textStyleMinimumProperty.stylename)
 			Next
 			'TextPositionProperty.alignStrings -> ComboBox
 			For Each position In textPositionProperty.alignStrings
-				m_CmbAttdefPos.Items.Add(CType(position, String))
-				m_CmbTextPos.Items.Add(CType(position, String))
+				m_CmbAttdefPos.Items.Add(position)
+				m_CmbTextPos.Items.Add(position)
 			Next
 
 			' A saved file missing from the shown MRU entries is replaced by the first entry. With
@@ -200,7 +200,7 @@ Partial Public Class DlgShpLoadOption
 		Dim path_new As String
 		Dim path_old As String
 		Dim minimumSize As Double
-		Dim minimumGap As Double
+		Dim textHeight As Double
 		Dim minimumHeight As Double
 		Dim minimumWidth As Double
 
@@ -240,10 +240,9 @@ Partial Public Class DlgShpLoadOption
 						If minimumHeight <= 0 Then minimumHeight = minimumWidth
 						minimumSize = Math.Min(minimumWidth, minimumHeight) / 5.0#
 						m_EditHatchScale.Text = String.Format("{0:0.######}", minimumSize)
-						minimumGap = minimumHeight / 5.0#
-						m_EditAttdefHeight.Text = String.Format("{0:0.######}", minimumGap)
-						minimumGap = minimumHeight / 5.0#
-						m_EditTextHeight.Text = String.Format("{0:0.######}", minimumGap)
+						textHeight = minimumHeight / 5.0#
+						m_EditAttdefHeight.Text = String.Format("{0:0.######}", textHeight)
+						m_EditTextHeight.Text = String.Format("{0:0.######}", textHeight)
 					End If
 				End If
 
@@ -281,7 +280,7 @@ Partial Public Class DlgShpLoadOption
 	Private Sub CmbPath_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) _
 	Handles m_CmbPath.SelectionChangeCommitted
 		Dim minimumSize As Double
-		Dim minimumGap As Double
+		Dim textHeight As Double
 		Dim minimumHeight As Double
 		Dim minimumWidth As Double
 		Dim path As String
@@ -318,10 +317,9 @@ Partial Public Class DlgShpLoadOption
 						If minimumHeight <= 0 Then minimumHeight = minimumWidth
 						minimumSize = Math.Min(minimumWidth, minimumHeight) / 5.0#
 						m_EditHatchScale.Text = String.Format("{0:0.######}", minimumSize)
-						minimumGap = minimumHeight / 5.0#
-						m_EditAttdefHeight.Text = String.Format("{0:0.######}", minimumGap)
-						minimumGap = minimumHeight / 5.0#
-						m_EditTextHeight.Text = String.Format("{0:0.######}", minimumGap)
+						textHeight = minimumHeight / 5.0#
+						m_EditAttdefHeight.Text = String.Format("{0:0.######}", textHeight)
+						m_EditTextHeight.Text = String.Format("{0:0.######}", textHeight)
 					End If
 				End If
 				If Not Update_AllPages(m_CmbPath.Text, True) _
@@ -497,33 +495,33 @@ Partial Public Class DlgShpLoadOption
 	Handles m_BtnAttribPos.Click, m_BtnTextPos.Click
 		Try
 			Dim dlg As New DlgTextPosition
-			Dim shapeProperty As New TextPositionProperty
+			Dim positionProperty As New TextPositionProperty
 			If (sender Is m_BtnAttribPos) Then
-				shapeProperty.justify = Mode2Pos(m_oOptionValue.attdefStyleProperty.horizontalmode, _
+				positionProperty.justify = Mode2Pos(m_oOptionValue.attdefStyleProperty.horizontalmode, _
 				m_oOptionValue.attdefStyleProperty.verticalmode)
-				shapeProperty.stack = m_oOptionValue.attdefStack
-				shapeProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbAttdefPos.Text)
+				positionProperty.stack = m_oOptionValue.attdefStack
+				positionProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbAttdefPos.Text)
 			ElseIf (sender Is m_BtnTextPos) Then
-				shapeProperty.justify = Mode2Pos(m_oOptionValue.textStyleProperty.horizontalmode, _
+				positionProperty.justify = Mode2Pos(m_oOptionValue.textStyleProperty.horizontalmode, _
 				m_oOptionValue.textStyleProperty.verticalmode)
-				shapeProperty.stack = m_oOptionValue.textStack
-				shapeProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbTextPos.Text)
+				positionProperty.stack = m_oOptionValue.textStack
+				positionProperty.position = TextPositionProperty.GetPositionInBoundBlock(m_CmbTextPos.Text)
 			End If
-			dlg.text_position = shapeProperty
+			dlg.text_position = positionProperty
 			If (dlg.ShowDialog = DialogResult.OK) Then
-				shapeProperty = dlg.text_position
+				positionProperty = dlg.text_position
 				If (sender Is m_BtnAttribPos) Then
-					m_oOptionValue.attdefPosition = shapeProperty.position
-					m_oOptionValue.attdefStack = shapeProperty.stack
-					Pos2Mode(shapeProperty.justify, m_oOptionValue.attdefStyleProperty.horizontalmode, _
+					m_oOptionValue.attdefPosition = positionProperty.position
+					m_oOptionValue.attdefStack = positionProperty.stack
+					Pos2Mode(positionProperty.justify, m_oOptionValue.attdefStyleProperty.horizontalmode, _
 					m_oOptionValue.attdefStyleProperty.verticalmode)
-					m_CmbAttdefPos.Text = shapeProperty.GetAlignString()
+					m_CmbAttdefPos.Text = positionProperty.GetAlignString()
 				ElseIf (sender Is m_BtnTextPos) Then
-					m_oOptionValue.textPosition = shapeProperty.position
-					m_oOptionValue.textStack = shapeProperty.stack
-					Pos2Mode(shapeProperty.justify, m_oOptionValue.textStyleProperty.horizontalmode, _
+					m_oOptionValue.textPosition = positionProperty.position
+					m_oOptionValue.textStack = positionProperty.stack
+					Pos2Mode(positionProperty.justify, m_oOptionValue.textStyleProperty.horizontalmode, _
 					m_oOptionValue.textStyleProperty.verticalmode)
-					m_CmbTextPos.Text = shapeProperty.GetAlignString()
+					m_CmbTextPos.Text = positionProperty.GetAlignString()
 				End If
 
 			End If

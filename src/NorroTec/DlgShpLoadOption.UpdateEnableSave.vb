@@ -52,11 +52,11 @@ Partial Public Class DlgShpLoadOption
 
             Dim nShapeNum As Integer 'オブジェクト数
             Dim xMin(3), xMax(3) As Double 'バウンディングボックス
-            Dim projection As String
-            projection = String.Empty
+            Dim szShapeTypeString As String
+            szShapeTypeString = String.Empty
 
             ' Shapelibで，.shp/.shxヘッダ読み込み
-            If Not ReadSHPFileHeader(szShpPath, nShapeNum, m_nShapeType, projection, xMin, xMax) Then Exit Try
+            If Not ReadSHPFileHeader(szShpPath, nShapeNum, m_nShapeType, szShapeTypeString, xMin, xMax) Then Exit Try
             If m_nShapeType = ShapeType.SHPT_NULL Then
                 If bDisplayMsg = True Then
                     MsgBox(My.Resources.Resources.IDS_ERR_SHAPETYPE_NULL)
@@ -75,9 +75,9 @@ Partial Public Class DlgShpLoadOption
             ' earlier on leaves the previous fields in place.
             m_arDBFFieldData.Clear() 'フィールド初期化
 
-            Dim zerofieldnum As String 'フィールドの数
+            Dim szFieldNum As String 'フィールドの数
 
-            zerofieldnum = My.Resources.Resources.IDS_INFO_ZERO_FIELD
+            szFieldNum = My.Resources.Resources.IDS_INFO_ZERO_FIELD
             Dim dbfFile As String = System.IO.Path.ChangeExtension(szShpPath, "dbf")
 
             If System.IO.File.Exists(dbfFile) = True Then ' dbfファイルがある場合
@@ -127,11 +127,11 @@ Partial Public Class DlgShpLoadOption
                     Next
 
 
-                    For Each sCOlorExp As ShapeColorExpression In m_oOptionValue.shapeColorExp
-                        If sCOlorExp.fieldData Is Nothing Then
+                    For Each sColorExp As ShapeColorExpression In m_oOptionValue.shapeColorExp
+                        If sColorExp.fieldData Is Nothing Then
                             For Each fieldData As Shapelib.DBFFieldData In m_arDBFFieldData
                                 If fieldData.field.name = m_oOptionValue.currentFieldName Then
-                                    sCOlorExp.fieldData = fieldData
+                                    sColorExp.fieldData = fieldData
                                     Exit For
                                 End If
                             Next
@@ -141,7 +141,7 @@ Partial Public Class DlgShpLoadOption
 
                 ' The general page shows the field count. Without a .dbf it shows the resource
                 ' text set above instead.
-                zerofieldnum = nFieldNum.ToString()
+                szFieldNum = nFieldNum.ToString()
             Else
                 m_bExistDbf = False
                 ' Without a .dbf and without messages, loading goes on silently. The field list is
@@ -162,7 +162,7 @@ Partial Public Class DlgShpLoadOption
 
             ' The pages are filled before the Enable routines run, because those routines read the
             ' check and selection states of the filled controls.
-            Update_GeneralPage(szShpPath, m_nShapeType, projection, nShapeNum, zerofieldnum, xMin, xMax)
+            Update_GeneralPage(szShpPath, m_nShapeType, szShapeTypeString, nShapeNum, szFieldNum, xMin, xMax)
             Update_AttribPage(m_arDBFFieldData, m_nShapeType)
             Update_LabelPage(m_arDBFFieldData)
 
@@ -540,20 +540,20 @@ Partial Public Class DlgShpLoadOption
             Mode2Pos = 0
             Select Case hmode
                 Case Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextCenter
-                    Mode2Pos = &H20
+                    Mode2Pos = TextPositionProperty.POS_HORZ_CENTER
                 Case Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextRight
-                    Mode2Pos = &H40
+                    Mode2Pos = TextPositionProperty.POS_HORZ_RIGHT
                 Case Else
-                    Mode2Pos = &H10
+                    Mode2Pos = TextPositionProperty.POS_HORZ_LEFT
             End Select
 
             Select Case vmode
                 Case Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextVerticalMid
-                    Mode2Pos = Mode2Pos Or &H2
+                    Mode2Pos = Mode2Pos Or TextPositionProperty.POS_VERT_MIDDLE
                 Case Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextBottom
-                    Mode2Pos = Mode2Pos Or &H4
+                    Mode2Pos = Mode2Pos Or TextPositionProperty.POS_VERT_BELOW
                 Case Else
-                    Mode2Pos = Mode2Pos Or &H1
+                    Mode2Pos = Mode2Pos Or TextPositionProperty.POS_VERT_ABOVE
             End Select
 
         Catch e As System.Exception
@@ -576,18 +576,18 @@ Partial Public Class DlgShpLoadOption
             Dim hflg As Integer = posFlg And &HF0
 
             Select Case hflg
-                Case &H20
+                Case TextPositionProperty.POS_HORZ_CENTER
                     hmode = Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextCenter
-                Case &H40
+                Case TextPositionProperty.POS_HORZ_RIGHT
                     hmode = Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextRight
                 Case Else
                     hmode = Autodesk.AutoCAD.DatabaseServices.TextHorizontalMode.TextLeft
             End Select
 
             Select Case posFlg And &HF
-                Case &H2
+                Case TextPositionProperty.POS_VERT_MIDDLE
                     vmode = Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextVerticalMid
-                Case &H4
+                Case TextPositionProperty.POS_VERT_BELOW
                     vmode = Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextBottom
                 Case Else
                     vmode = Autodesk.AutoCAD.DatabaseServices.TextVerticalMode.TextTop
