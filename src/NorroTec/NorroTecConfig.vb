@@ -17,7 +17,7 @@ Namespace NorroTec
 ''' option. RegLoad and RegSave keep them in the registry.
 ''' </summary>
 Public Class NorroTecConfig
-    Private m_loadOption As New ShapeLoadOption   'Document mode 도면층 읽기 옵션
+    Private m_loadOption As New ShapeLoadOption   'Document mode レイヤ読込オプション
 
     'Toolbar
     Private m_toolbarDockStatus As Autodesk.AutoCAD.Interop.Common.AcToolbarDockStatus = Autodesk.AutoCAD.Interop.Common.AcToolbarDockStatus.acToolbarFloating

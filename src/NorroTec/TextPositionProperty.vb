@@ -28,7 +28,7 @@ Namespace NorroTec
         End Enum
 
         Public Enum MultiTextStack
-            MTS_HORZ = 0 '堆积方向(文本行相对于参照块从左到右或从右到左堆积)
+            MTS_HORZ = 0 '積み重ね方向(文字列の行を参照ブロックに対して左から右、または右から左に積み重ねる)
             MTS_VERT
         End Enum
         ''' <summary>
